@@ -1,0 +1,4 @@
+Partial Class frmMessenger
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,8 @@
+Partial Friend Class frmMessenger
+    Inherits System.Windows.Forms.Form
+
+#Region " Window Designer Generated "
+
+#End Region
+
+End Class
