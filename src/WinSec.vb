@@ -20,7 +20,11 @@ Friend Class WinSec
 
     Friend Shared Function Hash(ByVal sInStr As String) As String
         Dim key() As Byte = Encoding.ASCII.GetBytes(sInStr)
-        Dim hashBytes() As Byte = hasher.ComputeHash(key)
+        Dim hashBytes() As Byte
+        ' The one hasher is shared by every connection thread.
+        SyncLock hasher
+            hashBytes = hasher.ComputeHash(key)
+        End SyncLock
 
         Return Convert.ToBase64String(hashBytes, 0, hashBytes.Length)
     End Function
@@ -32,14 +36,16 @@ Friend Class WinSec
     ' 
     ' Inputs:	sSourceData as String
     '           - Plain string.
+    '           sKey as String
+    '           - Optional key; the same key must be given to Decrypt.
     '
     ' Returns: An string that is encoded.
     '
-    Friend Shared Function Encrypt(ByVal sSourceData As String) As String
-        Dim byKey() As Byte = Encoding.ASCII.GetBytes("KEY_HERE")
+    Friend Shared Function Encrypt(ByVal sSourceData As String, Optional ByVal sKey As String = "") As String
+        Dim byKey() As Byte = KeyBytes(sKey)
         Dim byIV() As Byte = {1, 2, 3, 4, 5, 6, 7, 8}
 
-        Dim byBaby() As Byte = Encoding.ASCII.GetBytes(sSourceData)
+        Dim byBaby() As Byte = Encoding.UTF8.GetBytes(sSourceData)
         Dim mstrmMemStrm As New MemoryStream
         Dim desProvider As New DESCryptoServiceProvider
         Dim cryptostream As New CryptoStream(mstrmMemStrm, desProvider.CreateEncryptor(byKey, byIV), CryptoStreamMode.Write)
@@ -58,11 +64,13 @@ Friend Class WinSec
     ' 
     ' Inputs: sSourceData As String
     '           - Encoded string.
+    '           sKey as String
+    '           - Optional key it was encoded with.
     '
     ' Returns: An string that is decoded. 
     '
-    Friend Shared Function Decrypt(ByVal sSourceData As String) As String
-        Dim byKey() As Byte = Encoding.ASCII.GetBytes("KEY_HERE")
+    Friend Shared Function Decrypt(ByVal sSourceData As String, Optional ByVal sKey As String = "") As String
+        Dim byKey() As Byte = KeyBytes(sKey)
         Dim byIV() As Byte = {1, 2, 3, 4, 5, 6, 7, 8}
 
         Dim inputbyteArray() As Byte = Convert.FromBase64String(sSourceData)
@@ -72,6 +80,12 @@ Friend Class WinSec
         Dim decryptStreamReader As New StreamReader(cryptostream)
 
         Return decryptStreamReader.ReadToEnd
+    End Function
+
+    ' The 8-byte DES key: the default one, or one made from the given key's hash.
+    Private Shared Function KeyBytes(ByVal sKey As String) As Byte()
+        If String.IsNullOrEmpty(sKey) Then Return Encoding.ASCII.GetBytes("KEY_HERE")
+        Return Encoding.ASCII.GetBytes(Hash(sKey).Substring(0, 8))
     End Function
 
     Friend Shared Function Shuffle(ByVal sInStr As String) As String

@@ -17,12 +17,6 @@ Partial Friend Class frmMessenger
     'Other public field.
 
     'Other fields
-    Friend args() As Object
-    Friend localEndPoint As IPEndPoint
-    Friend swMsgLog As StreamWriter
-    Friend swStatLog As StreamWriter
-    Friend listenerSocket As Socket
-    Friend activeConnector As Connector
 
 #End Region
 

@@ -621,7 +621,8 @@ Module modMessenger
 
             ' App Max Seconds conversion call.
             sString = "GW<Yj]Vb]]UXpoHvvGj]K["
-            maxSeconds = CInt(Decrypt(sString, String.Empty, String.Empty, sDecKey))
+            sString = Decrypt(sString, String.Empty, String.Empty, sDecKey)
+            maxSeconds = If(IsNumeric(sString), CInt(sString), 3600)
 
             ' Initialize the error time-out time-count value.
             timeCount = 0
@@ -630,8 +631,8 @@ Module modMessenger
                 machineName = Process.GetCurrentProcess().MachineName
                 moduleName = Process.GetCurrentProcess().ProcessName
 
-                ' Verify that the name of this module is Instant Messenger.
-                If Not String.Equals(moduleName, appName) Then
+                ' Verify that the name of this module is the program's own assembly name.
+                If Not String.Equals(moduleName, Reflection.Assembly.GetExecutingAssembly().GetName().Name) Then
                     Environment.Exit(Environment.ExitCode)
                 End If
 
@@ -1490,9 +1491,6 @@ Module modMessenger
             ' Main App execution.
             If serverMode Then
 
-                ' Initialize max accept limit to default setting.
-                maxAcceptLimit = Integer.MaxValue
-
                 ' Initialize client list to Nothing.
                 disconnectClient = Nothing
                 clientListCount = 0
@@ -1972,7 +1970,7 @@ Module modMessenger
         End Try
     End Function
 
-    Friend Function MsgWin(ByVal sMessage As String, ByVal sMsgTitle As String, ByVal iButtonChoice As Integer, Optional ByVal iStartPos As Integer = 4) As Integer
+    Friend Function MsgWin(ByVal sMessage As String, ByVal sMsgTitle As String, Optional ByVal iButtonChoice As Integer = 0, Optional ByVal iStartPos As Integer = 4) As Integer
         Dim winMsg As frmMsgWin = New frmMsgWin()
 
         Try
