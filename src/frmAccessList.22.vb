@@ -145,7 +145,7 @@ Partial Friend Class frmAccessList
 
                             sb.Append(sHostStart)
                             sb.Append(Encrypt _
-                                (.refuseList(i).hostName, "", "", _
+                                (.refuseList(i).hostName, "", appPass, _
                                 xEHash))
                             sb.Append(sHostEnd)
 

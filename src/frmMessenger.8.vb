@@ -359,8 +359,8 @@ Partial Friend Class frmMessenger
             Dim timeText As String = DateAndTime.Now.ToLongTimeString
             Dim dateText As String = Format(DateAndTime.Now, "MMM dd, yyyy")
 
-            If (statDispLimit < System.Int32.MaxValue AndAlso lvwStatusDisp.Text.Trim.Length > statDispLimit) OrElse _
-                (statDispLimit = System.Int32.MaxValue AndAlso lvwStatusDisp.Text.Trim.Length > (statDispLimit - 1000)) Then
+            If (statDispLimit < System.Int32.MaxValue AndAlso lvwStatusDisp.Items.Count > statDispLimit) OrElse _
+                (statDispLimit = System.Int32.MaxValue AndAlso lvwStatusDisp.Items.Count > (statDispLimit - 1000)) Then
                 'Clear the status/error display when it exceeds its limit
                 With lvwStatusDisp
                     .BeginUpdate()

@@ -221,7 +221,7 @@ Partial Friend Class frmSelectServerList
 								iEndIndex = sContents.IndexOf(sApostropheEndServerListIndex, iNumberOfCharactersProcessedInString)
 								If iEndIndex >= iNumberOfCharactersProcessedInString Then
 									s = sContents.Substring(iNumberOfCharactersProcessedInString, iEndIndex - iNumberOfCharactersProcessedInString)
-									stmp = modRegOps.Decrypt(s, String.Empty, modMessenger.homeSite, s2)
+									stmp = modRegOps.Decrypt(s, String.Empty, modMessenger.appPass, s2)
 									' A value that is not numeric gives -1, meaning no selection.
 									' A numeric value outside the Integer range makes CInt throw,
 									' and the outer Catch turns that into False.
@@ -268,7 +268,7 @@ Partial Friend Class frmSelectServerList
 																	iEndIndex = sContents.IndexOf(sApostropheEndName, iNumberOfCharactersProcessedInString)
 																	If iEndIndex >= iNumberOfCharactersProcessedInString Then
 																		s = sContents.Substring(iNumberOfCharactersProcessedInString, iEndIndex - iNumberOfCharactersProcessedInString)
-																		stmp = modRegOps.Decrypt(s, String.Empty, modMessenger.homeSite, s2)
+																		stmp = modRegOps.Decrypt(s, String.Empty, modMessenger.appPass, s2)
 																		' A server whose name decrypts to blank text gets no
 																		' entry, and its other fields are not read, because
 																		' bNewServer stays False.
@@ -296,7 +296,7 @@ Partial Friend Class frmSelectServerList
 																		iEndIndex = sContents.IndexOf(sApostropheEndLoginName, iNumberOfCharactersProcessedInString)
 																		If iEndIndex >= iNumberOfCharactersProcessedInString Then
 																			s = sContents.Substring(iNumberOfCharactersProcessedInString, iEndIndex - iNumberOfCharactersProcessedInString)
-																			response(iServerListCount).loginName = modRegOps.Decrypt(s, String.Empty, modMessenger.homeSite, s2)
+																			response(iServerListCount).loginName = modRegOps.Decrypt(s, String.Empty, modMessenger.appPass, s2)
 																			iNumberOfCharactersProcessedInString = iEndIndex + sApostropheEndLoginName.Length
 																		End If
 																	End If
