@@ -13,7 +13,6 @@ Partial Module modConfig
         Dim sAll As String
         Dim sSection, sHead, sList As String
 
-        If localServer Is Nothing Then localServer = New ServerID()
         Try
             If Not File.Exists(configFile) Then Return False
             sAll = File.ReadAllText(configFile)

@@ -56,13 +56,14 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub LoadConfigOfAMissingFileKeepsTheDefaults()
+    Public Sub LoadConfigOfAMissingFileKeepsTheDefaultsAndNoLocalServerForAClient()
         configFile = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".sim")
         serverMode = False
         localServer = Nothing
         remoteServerList = Nothing
         Assert.False(LoadConfig())
-        Assert.NotNull(localServer.IP)
+        ' A client has no local server: the Connector then logs in from localAddress.
+        Assert.Null(localServer)
     End Sub
 
 End Class
