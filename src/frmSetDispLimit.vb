@@ -176,35 +176,35 @@ Friend Class frmSetDispLimit
         Exit Sub
     End Sub
 
-    Private Sub btnOK_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub btnOK_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnOK.MouseDown
         btnOK.BackgroundImage = btn52x20.Images(0)
     End Sub
 
-    Private Sub btnOK_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOK_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.MouseLeave
         btnOK.BackgroundImage = btn52x20.Images(1)
     End Sub
 
-    Private Sub btnOK_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOK_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.MouseEnter
         btnOK.BackgroundImage = btn52x20.Images(2)
     End Sub
 
-    Private Sub btnOK_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub btnOK_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnOK.MouseUp
 
     End Sub
 
-    Private Sub btnCancel_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub btnCancel_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnCancel.MouseDown
         btnCancel.BackgroundImage = btn52x20.Images(0)
     End Sub
 
-    Private Sub btnCancel_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCancel_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.MouseLeave
         btnCancel.BackgroundImage = btn52x20.Images(1)
     End Sub
 
-    Private Sub btnCancel_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCancel_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.MouseEnter
         btnCancel.BackgroundImage = btn52x20.Images(2)
     End Sub
 
-    Private Sub btnCancel_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub btnCancel_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnCancel.MouseUp
 
     End Sub
 
