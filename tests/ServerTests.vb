@@ -1,0 +1,101 @@
+Imports System.Net.Sockets
+Imports System.Threading
+
+' Server mode: logins through ConnectionClient, the access lists they pass.
+Public Class ServerTests
+
+    ' Lets the form's thread run what the connection threads hand it, until done() or 10 s.
+    Friend Shared Sub PumpUntil(done As Func(Of Boolean))
+        Dim limit As Date = Now.AddSeconds(10)
+        Do Until done() OrElse Now > limit
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+    End Sub
+
+    Friend Shared Function NewID(name As String, host As String, ip As String) As ID
+        Dim id As New ID()
+        id.name = name : id.hostName = host : id.IP = IPAddress.Parse(ip)
+        id.connectToIP = IPAddress.Loopback
+        Return id
+    End Function
+
+    Private Shared client As TcpClient
+
+    ' Starts a server window (not shown) and answers one login with the given password.
+    Private Shared Function LoginResult(pwd As String, Optional clientHost As String = "pc1") As InstantMessage
+        serverMode = True
+        appExit = False
+        winServer = New frmMessenger()
+        Dim handle As IntPtr = winServer.Handle
+        localServer = New ServerID("srv", String.Empty, "pw", "srvhost", IPAddress.Loopback, 0)
+        clientListIndex = 0
+        clientConnection = New ConnectionClient(0) {}
+        onlineList = Nothing
+
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        client = New TcpClient()
+        client.Connect(IPAddress.Loopback, CType(listener.LocalEndpoint, IPEndPoint).Port)
+        clientConnection(0) = New ConnectionClient(listener.AcceptSocket())
+        listener.Stop()
+
+        Dim stream As NetworkStream = client.GetStream()
+        Dim request As New InstantMessage(NewID("bob", clientHost, "10.9.8.7"), MessageType.LoginRequest)
+        request.msgLoginRequest.pwd = pwd
+        Dim writer As New BinaryWriter(stream)
+        writer.Write(request.GetMsgStr())
+        writer.Flush()
+
+        Dim answer As String = Nothing
+        Dim reader As New Thread(Sub()
+                                     Try
+                                         answer = New BinaryReader(stream).ReadString()
+                                     Catch ex As Exception
+                                     End Try
+                                 End Sub)
+        reader.Start()
+        PumpUntil(Function() answer IsNot Nothing)
+        Assert.NotNull(answer)
+        Return New InstantMessage(answer)
+    End Function
+
+    <Fact>
+    Public Sub ALoginWithTheServerPasswordIsTakenAndListed()
+        serverPrefs = New Preferences()
+        Dim answer As InstantMessage = LoginResult("pw")
+        Assert.Equal(ResultType.Accept, answer.msgLoginResponse.result)
+        PumpUntil(Function() winServer.lvwOnlineList.Items.Count > 0)
+        Assert.Equal("bob", winServer.lvwOnlineList.Items(0).Text)
+        ' The client stops: the server takes it off its list.
+        Dim writer As New BinaryWriter(client.GetStream())
+        writer.Write(Hash("Client Stops") & ControlChars.NullChar)
+        writer.Flush()
+        PumpUntil(Function() winServer.lvwOnlineList.Items.Count = 0)
+        Assert.Equal(0, winServer.lvwOnlineList.Items.Count)
+        client.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ALoginWithAWrongPasswordIsRefused()
+        serverPrefs = New Preferences()
+        Assert.Equal(ResultType.Invalid, LoginResult("nope").msgLoginResponse.result)
+        client.Close()
+        PumpUntil(Function() winServer.lvwStatusDisp.Items.Count > 0)
+        Assert.Equal(0, winServer.lvwOnlineList.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ALoginFromARefusedHostIsTurnedAway()
+        serverPrefs = New Preferences()
+        serverPrefs.accessPrefs.refuseListEnable = True
+        Dim refused As New clsAccessList()
+        refused.hostName = "badpc" : refused.entryOpt = EntryMode.UseHostNameOnly
+        serverPrefs.accessPrefs.refuseList = {refused}
+        Assert.Equal(ResultType.Reject, LoginResult("pw", "badpc").msgLoginResponse.result)
+        client.Close()
+        PumpUntil(Function() winServer.lvwStatusDisp.Items.Count > 0)
+        Assert.Equal(0, winServer.lvwOnlineList.Items.Count)
+    End Sub
+
+End Class
