@@ -1,0 +1,101 @@
+Imports System.Reflection
+
+' The access list (.apl) and server list (.rsl) files, and the access-list rules.
+Public Class ListFileTests
+
+    Private Shared Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    Private Shared Function Field(target As Object, name As String) As FieldInfo
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+    End Function
+
+    Private Shared Function Entry(frIP As String, toIP As String, host As String, opt As EntryMode) As clsAccessList
+        Dim e As New clsAccessList()
+        e.frIP = frIP : e.toIP = toIP : e.hostName = host : e.entryOpt = opt
+        Return e
+    End Function
+
+    <Fact>
+    Public Sub AnAccessListSavedToAnAplFileOpensAsItWasSaved()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".apl")
+        homeSite = "site" : appPass = "pw" : passHint = "hint"
+        accessPrefs = New clsAccessPrefs()
+        accessPrefs.acceptListEnable = True
+        accessPrefs.acceptList = {Entry("10.0.0.1", "10.0.0.9", "good", EntryMode.UseEitherIPOrHostName)}
+        accessPrefs.refuseList = {Entry("10.0.1.1", "10.0.1.1", "bad", EntryMode.UseBothIPAndhostName)}
+        Using f As New frmAccessList()
+            Assert.True(CallPrivate(f, "SaveAccessList", file))
+            accessPrefs = New clsAccessPrefs()
+            Assert.True(CallPrivate(f, "OpenAccessList", file))
+        End Using
+        Assert.True(accessPrefs.acceptListEnable)
+        Assert.False(accessPrefs.refuseListEnable)
+        Assert.Equal("good", accessPrefs.acceptList(0).hostName)
+        Assert.Equal("10.0.0.9", accessPrefs.acceptList(0).toIP)
+        Assert.Equal(2, accessPrefs.acceptList(0).entryOpt)
+        Assert.Equal("10.0.1.1", accessPrefs.refuseList(0).frIP)
+        Assert.Equal("bad", accessPrefs.refuseList(0).hostName)
+        Assert.Equal(3, accessPrefs.refuseList(0).entryOpt)
+        Assert.Equal("pw", appPass)
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub AServerListSavedToAnRslFileOpensAsItWasSaved()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".rsl")
+        homeSite = "site" : appPass = "pw" : passHint = "hint"
+        Using f As New frmSelectServerList()
+            Field(f, "mTempList").SetValue(f, New ServerID() { _
+                New ServerID("north", "me", "p1", "n", IPAddress.Parse("10.0.0.5"), 6000), _
+                New ServerID("south", "you", "p2", "s", IPAddress.Parse("10.0.0.6"), 6001)})
+            Field(f, "miTempIndex").SetValue(f, 1)
+            Assert.True(CallPrivate(f, "SaveRemoteServerList", file))
+            Field(f, "mTempList").SetValue(f, Nothing)
+            Field(f, "miTempIndex").SetValue(f, -1)
+            Assert.True(CallPrivate(f, "OpenRemoteServerList", file))
+            Dim list() As ServerID = Field(f, "mTempList").GetValue(f)
+            Assert.Equal(1, Field(f, "miTempIndex").GetValue(f))
+            Assert.Equal(2, list.Length)
+            Assert.Equal("south", list(1).name)
+            Assert.Equal("you", list(1).loginName)
+            Assert.Equal("p2", list(1).pass)
+            Assert.Equal("s", list(1).hostName)
+            Assert.Equal("10.0.0.6", list(1).IP.ToString())
+            Assert.Equal(6001, list(1).port)
+        End Using
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub AccessListCheckOKAppliesEachEntryMode()
+        Dim prefs As New Preferences()
+        Assert.True(AccessListCheckOK(prefs, "any", "10.1.1.1"))
+        prefs.accessPrefs.acceptListEnable = True
+        prefs.accessPrefs.acceptList = {Entry("10.1.1.1", "10.1.1.1", String.Empty, EntryMode.UseIPOnly)}
+        Assert.True(AccessListCheckOK(prefs, "any", "10.1.1.1"))
+        Assert.False(AccessListCheckOK(prefs, "any", "10.1.1.2"))
+        prefs.accessPrefs.acceptList = {Entry("10.1.1.1", "10.1.1.9", String.Empty, EntryMode.UseIPOnly)}
+        Assert.True(AccessListCheckOK(prefs, "any", "10.1.1.5"))
+        Assert.False(AccessListCheckOK(prefs, "any", "10.1.2.5"))
+        prefs.accessPrefs.acceptList = {Entry(String.Empty, String.Empty, "PC1", EntryMode.UseHostNameOnly)}
+        Assert.True(AccessListCheckOK(prefs, "pc1", "10.1.1.5"))
+        Assert.False(AccessListCheckOK(prefs, "pc2", "10.1.1.5"))
+        prefs.accessPrefs.acceptList = {Entry("10.1.1.1", "10.1.1.1", "pc1", EntryMode.UseEitherIPOrHostName)}
+        Assert.True(AccessListCheckOK(prefs, "pc9", "10.1.1.1"))
+        Assert.True(AccessListCheckOK(prefs, "pc1", "10.9.9.9"))
+        Assert.False(AccessListCheckOK(prefs, "pc9", "10.9.9.9"))
+        prefs.accessPrefs.acceptList = {Entry("10.1.1.1", "10.1.1.1", "pc1", EntryMode.UseBothIPAndhostName)}
+        Assert.True(AccessListCheckOK(prefs, "pc1", "10.1.1.1"))
+        Assert.False(AccessListCheckOK(prefs, "pc9", "10.1.1.1"))
+        Assert.False(AccessListCheckOK(prefs, "pc1", "10.9.9.9"))
+        ' A refused host is turned away even when the accept list takes it.
+        prefs.accessPrefs.acceptListEnable = False
+        prefs.accessPrefs.refuseListEnable = True
+        prefs.accessPrefs.refuseList = {Entry("10.1.1.1", "10.1.1.1", "pc1", EntryMode.UseEitherIPOrHostName)}
+        Assert.False(AccessListCheckOK(prefs, "pc1", "10.2.2.2"))
+        Assert.True(AccessListCheckOK(prefs, "pc2", "10.2.2.2"))
+    End Sub
+
+End Class
