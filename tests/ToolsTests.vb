@@ -1,0 +1,108 @@
+' Main-window tools: undo and redo, display limits, MsgWin's answers, frmSetDispLimit.
+Public Class ToolsTests
+
+    Private Shared Function Entry(text As String) As UndoEntry
+        Dim e As New UndoEntry()
+        e.textStr = text : e.selStart = text.Length
+        Return e
+    End Function
+
+    <Fact>
+    Public Sub UndoAndRedoStepThroughTypedRuns()
+        ' As rtbMsgInput_TextChanged records them: a run of keys is one step, Enter starts the next.
+        Dim undo As New clsUndoList()
+        undo.entry = {Entry(String.Empty)}
+        undo.UpdateUndoList(Entry("o"), undo.currentIndex)
+        undo.UpdateUndoList(Entry("one"), undo.currentIndex - 1)
+        undo.UpdateUndoList(Entry("one" & vbLf), undo.currentIndex)
+        undo.UpdateUndoList(Entry("one" & vbLf & "t"), undo.currentIndex)
+        undo.UpdateUndoList(Entry("one" & vbLf & "two"), undo.currentIndex - 1)
+        Dim shown As UndoEntry = Nothing
+        Assert.True(undo.GetUndoElement(shown, 1))
+        Assert.Equal("one", shown.textStr)
+        Assert.True(undo.GetUndoElement(shown, 0))
+        Assert.Equal(String.Empty, shown.textStr)
+        Assert.True(undo.GetUndoElement(shown, undo.length - 1))
+        Assert.Equal("one" & vbLf & "two", shown.textStr)
+    End Sub
+
+    <Fact>
+    Public Sub TheMessageDisplayShowsEncryptedMessagesAndKeepsItsLimit()
+        homeSite = "site"
+        msgDispBusy = False
+        msgDispLimit = 1000
+        Using f As New frmMessenger()
+            Dim msg As New DispMessage()
+            msg.msgSender = "bob"
+            msg.msgContent = Hash("<MsgEncrypt>") & Encrypt("a secret", String.Empty, homeSite)
+            f.MessageDisplay(msg)
+            Assert.Contains("a secret", f.rtbMsgDisp.Text)
+            msg.msgContent = New String("x"c, 600)
+            For i As Integer = 1 To 3
+                f.MessageDisplay(msg)
+            Next
+            ' Past the limit the display starts again with the newest message.
+            Assert.DoesNotContain("a secret", f.rtbMsgDisp.Text)
+            Assert.True(f.rtbMsgDisp.Text.Length < 1000)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheStatusListKeepsItsLimit()
+        statDispLimit = 1000
+        Using f As New frmMessenger()
+            For i As Integer = 1 To 1002
+                f.StatusDisplay("line " & i)
+            Next
+            Assert.True(f.lvwStatusDisp.Items.Count <= 1001)
+            Assert.Equal("line 1002", f.lvwStatusDisp.Items(f.lvwStatusDisp.Items.Count - 1).Text)
+        End Using
+    End Sub
+
+    ' Shows MsgWin with a button choice and clicks one of its buttons.
+    Private Shared Function Answer(choice As Integer, button As Integer) As Integer
+        Dim clicker As New Timer()
+        clicker.Interval = 200
+        AddHandler clicker.Tick, Sub()
+                                     For Each form As Form In Application.OpenForms
+                                         Dim win As frmMsgWin = TryCast(form, frmMsgWin)
+                                         If win IsNot Nothing AndAlso win.Visible Then
+                                             clicker.Stop()
+                                             Select Case button
+                                                 Case 1 : win.btnMsg1.PerformClick()
+                                                 Case 2 : win.btnMsg2.PerformClick()
+                                                 Case Else : win.btnMsg3.PerformClick()
+                                             End Select
+                                             Exit For
+                                         End If
+                                     Next
+                                 End Sub
+        clicker.Start()
+        Return MsgWin("text", "title", choice)
+    End Function
+
+    <Fact>
+    Public Sub MsgWinAnswersForEachButtonChoice()
+        Assert.Equal(CInt(DialogResult.OK), Answer(0, 1))
+        Assert.Equal(CInt(DialogResult.OK), Answer(1, 1))
+        Assert.Equal(CInt(DialogResult.Cancel), Answer(1, 2))
+        Assert.Equal(CInt(MsgBoxResult.Yes), Answer(MsgBoxStyle.YesNo, 1))
+        Assert.Equal(CInt(MsgBoxResult.No), Answer(MsgBoxStyle.YesNo, 2))
+        Assert.Equal(CInt(MsgBoxResult.Cancel), Answer(MsgBoxStyle.YesNoCancel, 3))
+    End Sub
+
+    <Fact>
+    Public Sub SetDispLimitChoosesTheLimitOfTheControlItWasOpenedFor()
+        msgDispLimit = Integer.MaxValue
+        statDispLimit = Integer.MaxValue
+        giObjectID = elementID.statusListView
+        Using f As New frmSetDispLimit()
+            f.Show()
+            f.tbrSetDispLimit.Value = 2
+            f.btnOK.PerformClick()
+        End Using
+        Assert.Equal(10000, statDispLimit)
+        Assert.Equal(Integer.MaxValue, msgDispLimit)
+    End Sub
+
+End Class
