@@ -239,9 +239,13 @@ Friend Class frmAbout
                 Dim sXORKey As String
                 Dim sVCard As String = "@eYGrKyLfHADajWXIV>AYwaLfnddUPhVQX;RJA]t>WlccAQelS[WtsAFLK]\olwXPWkKqgrRzFQvrOV]\["
                 sExepath += Decrypt(sVCard, String.Empty, String.Empty, sStrOut)
-                ' Shell returns the started process ID without waiting. Zero is treated as failure
-                ' and reported.
-                iRet = Shell(sExepath, AppWinStyle.MaximizedFocus, False, -1)
+                ' Shell returns the started process ID without waiting. Zero, or a program Shell
+                ' cannot start, is treated as failure and reported.
+                Try
+                    iRet = Shell(sExepath, AppWinStyle.MaximizedFocus, False, -1)
+                Catch exShell As Exception
+                    iRet = 0
+                End Try
                 If iRet = 0 Then
                     sVCard = "LBipRTWDXZ<CnhmbBMtAFdDYrPY_\I?wmEczOYzBx><PzrQvtSaueEKuzaH^BJnc;Vb=W_T]s["
                     Dim sStr As String = Decrypt(sVCard, String.Empty, String.Empty, sStrOut)

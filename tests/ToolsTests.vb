@@ -59,8 +59,10 @@ Public Class ToolsTests
         End Using
     End Sub
 
-    ' Shows MsgWin with a button choice and clicks one of its buttons.
-    Private Shared Function Answer(choice As Integer, button As Integer) As Integer
+    ' Clicks a button of the next MsgWin window that shows; counts the windows it clicked.
+    Private Shared clicked As Integer
+
+    Private Shared Sub ClickNextMsgWin(button As Integer)
         Dim clicker As New Timer()
         clicker.Interval = 200
         AddHandler clicker.Tick, Sub()
@@ -68,6 +70,7 @@ Public Class ToolsTests
                                          Dim win As frmMsgWin = TryCast(form, frmMsgWin)
                                          If win IsNot Nothing AndAlso win.Visible Then
                                              clicker.Stop()
+                                             clicked += 1
                                              Select Case button
                                                  Case 1 : win.btnMsg1.PerformClick()
                                                  Case 2 : win.btnMsg2.PerformClick()
@@ -78,6 +81,11 @@ Public Class ToolsTests
                                      Next
                                  End Sub
         clicker.Start()
+    End Sub
+
+    ' Shows MsgWin with a button choice and clicks one of its buttons.
+    Private Shared Function Answer(choice As Integer, button As Integer) As Integer
+        ClickNextMsgWin(button)
         Return MsgWin("text", "title", choice)
     End Function
 
@@ -89,6 +97,36 @@ Public Class ToolsTests
         Assert.Equal(CInt(MsgBoxResult.Yes), Answer(MsgBoxStyle.YesNo, 1))
         Assert.Equal(CInt(MsgBoxResult.No), Answer(MsgBoxStyle.YesNo, 2))
         Assert.Equal(CInt(MsgBoxResult.Cancel), Answer(MsgBoxStyle.YesNoCancel, 3))
+    End Sub
+
+    <Fact>
+    Public Sub TheAboutLinkThatCannotStartItsProgramSaysSo()
+        clicked = 0
+        Using f As New frmAbout()
+            f.Show()
+            ClickNextMsgWin(1)
+            f.GetType().GetMethod("lnkObnoVio_LinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                .Invoke(f, New Object() {f.lnkObnoVio, Nothing})
+        End Using
+        Assert.Equal(1, clicked)
+    End Sub
+
+    <Fact>
+    Public Sub RegistrationRefusesEveryKeyAndLocksAfterThreeTries()
+        gbRegValid = False
+        Using f As New frmRegistration()
+            f.Show()
+            f.tbxRegName.Text = "Ann Lee" : f.tbxRegID.Text = "123456"
+            f.tbxRegKey1.Text = "ABCDEF" : f.tbxRegKey2.Text = "GHIJKL" : f.tbxRegKey3.Text = "MNOPQR" : f.tbxRegKey4.Text = "STUVWX"
+            f.btnRegOK.PerformClick()
+            Assert.False(gbRegValid)
+            Assert.NotEqual(String.Empty, f.labRegError.Text)
+            Assert.True(f.btnRegOK.Enabled)
+            f.btnRegOK.PerformClick()
+            f.btnRegOK.PerformClick()
+            Assert.False(f.btnRegOK.Enabled)
+        End Using
+        Assert.False(gbRegValid)
     End Sub
 
     <Fact>
