@@ -9,6 +9,9 @@ Imports Microsoft.Win32
 
 Module modMessenger
 
+    ' Held while this copy runs (see Main's single-instance check).
+    Private instanceLock As FileStream
+
     ' ========== Public Form Data ==========
     Friend winAccList As frmAccessList
     Friend winConList As frmConnectionList
@@ -643,6 +646,15 @@ Module modMessenger
                 If arrProcess.Length > 1 Then
                     Environment.Exit(Environment.ExitCode)
                 End If
+
+                ' Mono lists the other copies under its runtime's name, so each copy also holds a
+                ' lock in the temp folder while it runs; a copy that can't take it shuts off.
+                instanceLock = New FileStream(Path.Combine(Path.GetTempPath(), moduleName & ".lock"), FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite)
+                Try
+                    instanceLock.Lock(0, 1)
+                Catch exLock As IOException
+                    Environment.Exit(Environment.ExitCode)
+                End Try
             Catch ex As Exception
                 ' Error getting list of processes.
             End Try
