@@ -98,4 +98,46 @@ Public Class ServerTests
         Assert.Equal(0, winServer.lvwOnlineList.Items.Count)
     End Sub
 
+    <Fact>
+    Public Sub TheConnectionListShowsAClientAndClosesItsConnection()
+        serverPrefs = New Preferences()
+        Assert.Equal(ResultType.Accept, LoginResult("pw").msgLoginResponse.result)
+        PumpUntil(Function() winServer.lvwOnlineList.Items.Count > 0)
+        ConListEdit()
+        Dim row As ListViewItem = winConList.lvwConList.Items(0)
+        Assert.Equal("bob", row.SubItems(1).Text)
+        Assert.Equal("pc1", row.SubItems(2).Text)
+        Assert.Equal("10.9.8.7", row.SubItems(3).Text)
+        row.Selected = True
+        winConList.btnCloseConnection.PerformClick()
+        ' The client is sent the disconnect command; once it has gone, the server's lists drop it.
+        Dim told As String = Nothing
+        Dim reader As New Thread(Sub()
+                                     Try
+                                         told = New BinaryReader(client.GetStream()).ReadString()
+                                     Catch ex As Exception
+                                     End Try
+                                 End Sub)
+        reader.Start()
+        PumpUntil(Function() told IsNot Nothing)
+        Assert.Equal(Hash("Disconnect") & ControlChars.NullChar, told)
+        client.Close()
+        PumpUntil(Function() winServer.lvwOnlineList.Items.Count = 0)
+        Assert.Equal(0, winServer.lvwOnlineList.Items.Count)
+        If winConList IsNot Nothing Then winConList.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ChangingTheServerPasswordKeepsTheNewOne()
+        localServer = New ServerID("srv", String.Empty, "old", "srvhost", IPAddress.Loopback, 0)
+        Using f As New frmSetSvrPass()
+            f.Show()
+            f.tbxNewSvrPass.Text = "new"
+            ToolsTests.ClickNextMsgWin(1)
+            f.btnOK.PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+        End Using
+        Assert.Equal("new", localServer.pass)
+    End Sub
+
 End Class

@@ -62,7 +62,7 @@ Public Class ToolsTests
     ' Clicks a button of the next MsgWin window that shows; counts the windows it clicked.
     Private Shared clicked As Integer
 
-    Private Shared Sub ClickNextMsgWin(button As Integer)
+    Friend Shared Sub ClickNextMsgWin(button As Integer)
         Dim clicker As New Timer()
         clicker.Interval = 200
         AddHandler clicker.Tick, Sub()
