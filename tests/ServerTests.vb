@@ -5,8 +5,8 @@ Imports System.Threading
 Public Class ServerTests
 
     ' Lets the form's thread run what the connection threads hand it, until done() or 10 s.
-    Friend Shared Sub PumpUntil(done As Func(Of Boolean))
-        Dim limit As Date = Now.AddSeconds(10)
+    Friend Shared Sub PumpUntil(done As Func(Of Boolean), Optional seconds As Double = 10)
+        Dim limit As Date = Now.AddSeconds(seconds)
         Do Until done() OrElse Now > limit
             Application.DoEvents()
             Thread.Sleep(10)
@@ -138,6 +138,66 @@ Public Class ServerTests
             Assert.Equal(DialogResult.OK, f.DialogResult)
         End Using
         Assert.Equal("new", localServer.pass)
+    End Sub
+
+    ' Sends a login request from a new client of the listening server; Nothing when no answer comes.
+    Private Shared Function TryLogin(port As Integer, name As String, ByRef socket As TcpClient) As InstantMessage
+        socket = New TcpClient()
+        socket.Connect(IPAddress.Loopback, port)
+        Dim request As New InstantMessage(NewID(name, name & "pc", "10.9.8.7"), MessageType.LoginRequest)
+        request.msgLoginRequest.pwd = "pw"
+        Dim writer As New BinaryWriter(socket.GetStream())
+        writer.Write(request.GetMsgStr())
+        writer.Flush()
+        Dim answer As String = Nothing
+        Dim stream As NetworkStream = socket.GetStream()
+        Dim reader As New Thread(Sub()
+                                     Try
+                                         answer = New BinaryReader(stream).ReadString()
+                                     Catch ex As Exception
+                                     End Try
+                                 End Sub)
+        reader.Start()
+        PumpUntil(Function() answer IsNot Nothing, 3)
+        Return If(answer Is Nothing, Nothing, New InstantMessage(answer))
+    End Function
+
+    <Fact>
+    Public Sub TheListenerTakesClientsUpToTheMaxClientsNumber()
+        serverMode = True
+        appExit = False
+        serverPrefs = New Preferences()
+        onlineList = Nothing
+        clientConnection = Nothing
+        maxAcceptLimit = 1
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        localServer = New ServerID("srv", String.Empty, "pw", "srvhost", IPAddress.Loopback, port)
+        winServer = New frmMessenger()
+        Dim handle As IntPtr = winServer.Handle
+        winServer.args = New Object(0) {}
+        Dim listen As New Thread(Sub() GetType(frmMessenger).GetMethod("Listener", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(winServer, Nothing))
+        listen.Start()
+        PumpUntil(Function() winServer.lvwStatusDisp.Items.Count > 0)
+
+        Dim first, second As TcpClient
+        Dim answer As InstantMessage = TryLogin(port, "ann", first)
+        Assert.NotNull(answer)
+        Assert.Equal(ResultType.Accept, answer.msgLoginResponse.result)
+        Assert.Null(TryLogin(port, "ben", second))
+
+        appExit = True
+        PumpUntil(Function() Not listen.IsAlive)
+        Assert.False(listen.IsAlive)
+        second.Close()
+        Dim writer As New BinaryWriter(first.GetStream())
+        writer.Write(Hash("Client Stops") & ControlChars.NullChar)
+        writer.Flush()
+        ' The program is leaving (appExit), so its lists are not updated any more.
+        PumpUntil(Function() False, 0.5)
+        first.Close()
     End Sub
 
 End Class
