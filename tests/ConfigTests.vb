@@ -1,12 +1,6 @@
 ' modConfig: what SaveConfig writes, LoadConfig reads back.
 Public Class ConfigTests
 
-    Private Shared Function Entry(frIP As String, toIP As String, host As String, opt As Integer) As clsAccessList
-        Dim e As New clsAccessList()
-        e.frIP = frIP : e.toIP = toIP : e.hostName = host : e.entryOpt = opt
-        Return e
-    End Function
-
     <Fact>
     Public Sub SaveConfigThenLoadConfigGivesBackServerListsAndAccessList()
         configFile = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".sim")
@@ -18,8 +12,8 @@ Public Class ConfigTests
         svrMsgDispWW = False
         serverPrefs = New Preferences()
         serverPrefs.accessPrefs.acceptListEnable = True
-        serverPrefs.accessPrefs.acceptList = {Entry("10.0.0.1", "10.0.0.9", "pc1", 2)}
-        serverPrefs.accessPrefs.refuseList = {Entry("10.0.1.1", "10.0.1.1", "bad", 1)}
+        serverPrefs.accessPrefs.acceptList = {ListFileTests.Entry("10.0.0.1", "10.0.0.9", "pc1", EntryMode.UseEitherIPOrHostName)}
+        serverPrefs.accessPrefs.refuseList = {ListFileTests.Entry("10.0.1.1", "10.0.1.1", "bad", EntryMode.UseHostNameOnly)}
         remoteServerList = {New ServerID("north", "me", "p1", "n", IPAddress.Parse("10.0.0.5"), 6000), _
                             New ServerID("south", "you", "p2", "s", IPAddress.Parse("10.0.0.6"), 6001)}
         remoteServerIndex = 1

@@ -11,7 +11,7 @@ Public Class ListFileTests
         Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
 
-    Private Shared Function Entry(frIP As String, toIP As String, host As String, opt As EntryMode) As clsAccessList
+    Friend Shared Function Entry(frIP As String, toIP As String, host As String, opt As EntryMode) As clsAccessList
         Dim e As New clsAccessList()
         e.frIP = frIP : e.toIP = toIP : e.hostName = host : e.entryOpt = opt
         Return e
