@@ -59,6 +59,31 @@ Public Class ToolsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PopupMenuItemsWorkOnTheControlTheyWereOpenedFor()
+        Using f As New frmMessenger()
+            f.rtbMsgDisp.Text = "line one"
+            giObjectID = elementID.msgDispRichTextBox
+            f.mniMainSelectAll.PerformClick()
+            f.mniMainCopy.PerformClick()
+            Assert.Equal("line one", gsCopyBuffer)
+            ClickNextMsgWin(1)
+            f.mniMainClear.PerformClick()
+            Assert.Equal(String.Empty, f.rtbMsgDisp.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WordWrapTogglesFollowTheirCheckBoxes()
+        Using f As New frmMessenger()
+            f.cbxMsgDispWordWrap.Checked = True
+            f.cbxMsgDispWordWrap.Checked = False
+            f.cbxMsgInputWordWrap.Checked = True
+            Assert.False(f.rtbMsgDisp.WordWrap)
+            Assert.True(f.rtbMsgInput.WordWrap)
+        End Using
+    End Sub
+
     ' Clicks a button of the next MsgWin window that shows; counts the windows it clicked.
     Private Shared clicked As Integer
 
