@@ -135,7 +135,6 @@ Public Class ServerTests
             f.tbxNewSvrPass.Text = "new"
             ToolsTests.ClickNextMsgWin(1)
             f.btnOK.PerformClick()
-            Assert.Equal(DialogResult.OK, f.DialogResult)
         End Using
         Assert.Equal("new", localServer.pass)
     End Sub

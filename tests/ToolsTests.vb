@@ -87,14 +87,22 @@ Public Class ToolsTests
     ' Clicks a button of the next MsgWin window that shows; counts the windows it clicked.
     Private Shared clicked As Integer
 
+    Private Shared clicker As Timer
+
     Friend Shared Sub ClickNextMsgWin(button As Integer)
-        Dim clicker As New Timer()
+        If clicker IsNot Nothing Then clicker.Stop()
+        ' What earlier connections still hand the forms is run first: under Mono it can end a
+        ' modal window's loop.
+        ServerTests.PumpUntil(Function() False, 0.5)
+        ' Only a window that shows after this call is clicked.
+        Dim before As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+        clicker = New Timer()
         clicker.Interval = 200
-        AddHandler clicker.Tick, Sub()
+        AddHandler clicker.Tick, Sub(sender, e)
                                      For Each form As Form In Application.OpenForms
                                          Dim win As frmMsgWin = TryCast(form, frmMsgWin)
-                                         If win IsNot Nothing AndAlso win.Visible Then
-                                             clicker.Stop()
+                                         If win IsNot Nothing AndAlso win.Visible AndAlso Not before.Contains(win) Then
+                                             CType(sender, Timer).Stop()
                                              clicked += 1
                                              Select Case button
                                                  Case 1 : win.btnMsg1.PerformClick()
