@@ -74,6 +74,25 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub AnUnregisteredCopyStopsPastItsOnlineTimeLimit()
+        Dim tick As Reflection.MethodInfo = GetType(frmMessenger).GetMethod("tmrClock_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        maxSeconds = 2
+        onlineList = New ID() {}
+        For Each registered As Boolean In {True, False}
+            gbRegValid = registered
+            Using f As New frmMessenger()
+                For i As Integer = 1 To 3
+                    tick.Invoke(f, New Object() {Nothing, EventArgs.Empty})
+                Next
+                ' Past maxSeconds ticks online, the clock stops and the window closes.
+                Assert.Equal(registered, f.tmrClock.Enabled)
+            End Using
+        Next
+        gbRegValid = False
+        onlineList = Nothing
+    End Sub
+
+    <Fact>
     Public Sub WordWrapTogglesFollowTheirCheckBoxes()
         Using f As New frmMessenger()
             f.cbxMsgDispWordWrap.Checked = True
