@@ -76,26 +76,23 @@ Public Class ServerTests
         client.Close()
     End Sub
 
-    <Fact>
-    Public Sub ALoginWithAWrongPasswordIsRefused()
-        serverPrefs = New Preferences()
-        Assert.Equal(ResultType.Invalid, LoginResult("nope").msgLoginResponse.result)
+    ' The refused client is told, the server's status list says so, and its online list stays empty.
+    Private Shared Sub AssertRefused(expected As ResultType, pwd As String, host As String)
+        Assert.Equal(expected, LoginResult(pwd, host).msgLoginResponse.result)
         client.Close()
         PumpUntil(Function() winServer.lvwStatusDisp.Items.Count > 0)
         Assert.Equal(0, winServer.lvwOnlineList.Items.Count)
     End Sub
 
     <Fact>
-    Public Sub ALoginFromARefusedHostIsTurnedAway()
+    Public Sub AWrongPasswordOrARefusedHostIsTurnedAway()
         serverPrefs = New Preferences()
+        AssertRefused(ResultType.Invalid, "nope", "pc1")
         serverPrefs.accessPrefs.refuseListEnable = True
         Dim refused As New clsAccessList()
         refused.hostName = "badpc" : refused.entryOpt = EntryMode.UseHostNameOnly
         serverPrefs.accessPrefs.refuseList = {refused}
-        Assert.Equal(ResultType.Reject, LoginResult("pw", "badpc").msgLoginResponse.result)
-        client.Close()
-        PumpUntil(Function() winServer.lvwStatusDisp.Items.Count > 0)
-        Assert.Equal(0, winServer.lvwOnlineList.Items.Count)
+        AssertRefused(ResultType.Reject, "pw", "badpc")
     End Sub
 
     <Fact>
