@@ -40,13 +40,13 @@ Public Class ServerTests
         clientConnection(0) = New ConnectionClient(listener.AcceptSocket())
         listener.Stop()
 
-        Dim stream As NetworkStream = client.GetStream()
-        Dim request As New InstantMessage(NewID("bob", clientHost, "10.9.8.7"), MessageType.LoginRequest)
-        request.msgLoginRequest.pwd = pwd
-        Dim writer As New BinaryWriter(stream)
-        writer.Write(request.GetMsgStr())
-        writer.Flush()
+        Dim answer As InstantMessage = SendLogin(client, "bob", clientHost, pwd, 10)
+        Assert.NotNull(answer)
+        Return answer
+    End Function
 
+    ' Reads one string the server sends, letting the form run meanwhile; Nothing when none comes in time.
+    Private Shared Function ReadAnswer(stream As NetworkStream, seconds As Double) As String
         Dim answer As String = Nothing
         Dim reader As New Thread(Sub()
                                      Try
@@ -55,9 +55,19 @@ Public Class ServerTests
                                      End Try
                                  End Sub)
         reader.Start()
-        PumpUntil(Function() answer IsNot Nothing)
-        Assert.NotNull(answer)
-        Return New InstantMessage(answer)
+        PumpUntil(Function() answer IsNot Nothing, seconds)
+        Return answer
+    End Function
+
+    ' Sends a login request with pwd on socket; the server's answer, or Nothing when none comes in time.
+    Private Shared Function SendLogin(socket As TcpClient, name As String, host As String, pwd As String, seconds As Double) As InstantMessage
+        Dim request As New InstantMessage(NewID(name, host, "10.9.8.7"), MessageType.LoginRequest)
+        request.msgLoginRequest.pwd = pwd
+        Dim writer As New BinaryWriter(socket.GetStream())
+        writer.Write(request.GetMsgStr())
+        writer.Flush()
+        Dim answer As String = ReadAnswer(socket.GetStream(), seconds)
+        Return If(answer Is Nothing, Nothing, New InstantMessage(answer))
     End Function
 
     <Fact>
@@ -108,15 +118,7 @@ Public Class ServerTests
         row.Selected = True
         winConList.btnCloseConnection.PerformClick()
         ' The client is sent the disconnect command; once it has gone, the server's lists drop it.
-        Dim told As String = Nothing
-        Dim reader As New Thread(Sub()
-                                     Try
-                                         told = New BinaryReader(client.GetStream()).ReadString()
-                                     Catch ex As Exception
-                                     End Try
-                                 End Sub)
-        reader.Start()
-        PumpUntil(Function() told IsNot Nothing)
+        Dim told As String = ReadAnswer(client.GetStream(), 10)
         Assert.Equal(Hash("Disconnect") & ControlChars.NullChar, told)
         client.Close()
         PumpUntil(Function() winServer.lvwOnlineList.Items.Count = 0)
@@ -140,22 +142,7 @@ Public Class ServerTests
     Private Shared Function TryLogin(port As Integer, name As String, ByRef socket As TcpClient) As InstantMessage
         socket = New TcpClient()
         socket.Connect(IPAddress.Loopback, port)
-        Dim request As New InstantMessage(NewID(name, name & "pc", "10.9.8.7"), MessageType.LoginRequest)
-        request.msgLoginRequest.pwd = "pw"
-        Dim writer As New BinaryWriter(socket.GetStream())
-        writer.Write(request.GetMsgStr())
-        writer.Flush()
-        Dim answer As String = Nothing
-        Dim stream As NetworkStream = socket.GetStream()
-        Dim reader As New Thread(Sub()
-                                     Try
-                                         answer = New BinaryReader(stream).ReadString()
-                                     Catch ex As Exception
-                                     End Try
-                                 End Sub)
-        reader.Start()
-        PumpUntil(Function() answer IsNot Nothing, 3)
-        Return If(answer Is Nothing, Nothing, New InstantMessage(answer))
+        Return SendLogin(socket, name, name & "pc", "pw", 3)
     End Function
 
     <Fact>
