@@ -24,10 +24,8 @@ Partial Module modConfig
         If sSection Is Nothing Then Return False
 
         ' The section's own values stand before its access preferences and server list.
-        sHead = sSection
-        If sHead.IndexOf(Hash("<Preferences>"), StringComparison.Ordinal) >= 0 Then
-            sHead = sHead.Substring(0, sHead.IndexOf(Hash("<Preferences>"), StringComparison.Ordinal))
-        End If
+        Dim iPrefs As Integer = sSection.IndexOf(Hash("<Preferences>"), StringComparison.Ordinal)
+        sHead = If(iPrefs >= 0, sSection.Substring(0, iPrefs), sSection)
 
         If serverMode Then
             ReadValues(TagValue(sHead, "Name"), Sub(v) localServer.name = v)
