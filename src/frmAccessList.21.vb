@@ -688,7 +688,11 @@ Partial Class frmAccessList
                 ' A typed name without an extension gets ".apl" added.
                 .DefaultExt = ".apl"
                 binDec = "et]Mm[grcNUTon=yu^RfXONViAauCaaFQ^CNyrmylW@ZXt_dciV^hf=ZK<SryKXjOnBsikL<zBcA>EAJniZ]b["
-                .Filter = modRegOps.Decrypt(binDec, String.Empty, String.Empty, sRef)
+                ' Decrypt gives hidden text back as it is; as a filter it throws, and the dialog goes on without one.
+                Try
+                    .Filter = modRegOps.Decrypt(binDec, String.Empty, String.Empty, sRef)
+                Catch exFilter As ArgumentException
+                End Try
                 .FilterIndex = 1
                 ' The dialog opens in the process's current directory, not a fixed folder.
                 .InitialDirectory = System.Environment.CurrentDirectory

@@ -226,9 +226,13 @@ Partial Friend Class frmAccessList
             With cd
                 .AddExtension = True
                 .DefaultExt = ".apl"
-                .Filter = Decrypt _
-                    ("et]Mm[grcNUTon=yu^RfXONViAauCaaFQ^CNyrmylW@ZXt_dciV^hf=ZK<SryKXjOnBsikL<zBcA>EAJniZ]b[", _
-                     "", "", vbNullString)
+                ' Decrypt gives hidden text back as it is; as a filter it throws, and the dialog goes on without one.
+                Try
+                    .Filter = Decrypt _
+                        ("et]Mm[grcNUTon=yu^RfXONViAauCaaFQ^CNyrmylW@ZXt_dciV^hf=ZK<SryKXjOnBsikL<zBcA>EAJniZ]b[", _
+                         "", "", vbNullString)
+                Catch exFilter As ArgumentException
+                End Try
                 .FilterIndex = 1
                 ' Starts in the process's current directory, which can differ from the program
                 ' folder.

@@ -452,7 +452,11 @@ Partial Friend Class frmSelectServerList
 				.CheckFileExists = True
 				.CheckPathExists = True
 				.DefaultExt = ".rsl"
-				.Filter = modRegOps.Decrypt(";KLVr\_Tn]d=q]I\m<DEX_BKsLva@NEqNXCTpiriJqxVxn=RvuI?LjHagvQt[A>y;[`lN;sYOagJLUIeCi\NWv;?eaTIV]V[", String.Empty, String.Empty, s2)
+				' Decrypt gives hidden text back as it is; as a filter it throws, and the dialog goes on without one.
+				Try
+					.Filter = modRegOps.Decrypt(";KLVr\_Tn]d=q]I\m<DEX_BKsLva@NEqNXCTpiriJqxVxn=RvuI?LjHagvQt[A>y;[`lN;sYOagJLUIeCi\NWv;?eaTIV]V[", String.Empty, String.Empty, s2)
+				Catch exFilter As ArgumentException
+				End Try
 				.FilterIndex = 1
 				.InitialDirectory = System.Environment.CurrentDirectory
 				.Multiselect = False
@@ -692,7 +696,11 @@ Partial Friend Class frmSelectServerList
 			With dlgSave
 				.AddExtension = True
 				.DefaultExt = ".rsl"
-				.Filter = modRegOps.Decrypt(";KLVr\_Tn]d=q]I\m<DEX_BKsLva@NEqNXCTpiriJqxVxn=RvuI?LjHagvQt[A>y;[`lN;sYOagJLUIeCi\NWv;?eaTIV]V[", String.Empty, String.Empty, s2)
+				' Decrypt gives hidden text back as it is; as a filter it throws, and the dialog goes on without one.
+				Try
+					.Filter = modRegOps.Decrypt(";KLVr\_Tn]d=q]I\m<DEX_BKsLva@NEqNXCTpiriJqxVxn=RvuI?LjHagvQt[A>y;[`lN;sYOagJLUIeCi\NWv;?eaTIV]V[", String.Empty, String.Empty, s2)
+				Catch exFilter As ArgumentException
+				End Try
 				.FilterIndex = 1
 				.InitialDirectory = System.Environment.CurrentDirectory
 				.OverwritePrompt = True

@@ -3,10 +3,6 @@ Imports System.Reflection
 ' The access list (.apl) and server list (.rsl) files, and the access-list rules.
 Public Class ListFileTests
 
-    Private Shared Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
-    End Function
-
     Private Shared Function Field(target As Object, name As String) As FieldInfo
         Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
@@ -17,6 +13,25 @@ Public Class ListFileTests
         Return e
     End Function
 
+    ' Answers the next file dialog with a file name. Under Mono the dialog is a form of its own,
+    ' whose only editable combo box takes the name.
+    Private Shared Sub AnswerFileDialog(file As String)
+        Dim answer As New Timer()
+        answer.Interval = 200
+        AddHandler answer.Tick, Sub(sender, e)
+                                    For Each form As Form In Application.OpenForms
+                                        Dim name As ComboBox = form.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                        If form.Visible AndAlso name IsNot Nothing Then
+                                            answer.Stop()
+                                            name.Text = file
+                                            form.AcceptButton.PerformClick()
+                                            Exit For
+                                        End If
+                                    Next
+                                End Sub
+        answer.Start()
+    End Sub
+
     <Fact>
     Public Sub AnAccessListSavedToAnAplFileOpensAsItWasSaved()
         Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".apl")
@@ -26,9 +41,11 @@ Public Class ListFileTests
         accessPrefs.acceptList = {Entry("10.0.0.1", "10.0.0.9", "good", EntryMode.UseEitherIPOrHostName)}
         accessPrefs.refuseList = {Entry("10.0.1.1", "10.0.1.1", "bad", EntryMode.UseBothIPAndhostName)}
         Using f As New frmAccessList()
-            Assert.True(CallPrivate(f, "SaveAccessList", file))
+            AnswerFileDialog(file)
+            f.mnuFilSaveAs.PerformClick()
             accessPrefs = New clsAccessPrefs()
-            Assert.True(CallPrivate(f, "OpenAccessList", file))
+            AnswerFileDialog(file)
+            f.mnuFilOpen.PerformClick()
         End Using
         Assert.True(accessPrefs.acceptListEnable)
         Assert.False(accessPrefs.refuseListEnable)
@@ -51,10 +68,13 @@ Public Class ListFileTests
                 New ServerID("north", "me", "p1", "n", IPAddress.Parse("10.0.0.5"), 6000), _
                 New ServerID("south", "you", "p2", "s", IPAddress.Parse("10.0.0.6"), 6001)})
             Field(f, "miTempIndex").SetValue(f, 1)
-            Assert.True(CallPrivate(f, "SaveRemoteServerList", file))
+            AnswerFileDialog(file)
+            f.mnuFilSaveAs.PerformClick()
             Field(f, "mTempList").SetValue(f, Nothing)
             Field(f, "miTempIndex").SetValue(f, -1)
-            Assert.True(CallPrivate(f, "OpenRemoteServerList", file))
+            AnswerFileDialog(file)
+            f.mnuFilOpen.PerformClick()
+            Assert.Equal(2, f.lbxServerList.Items.Count)
             Dim list() As ServerID = Field(f, "mTempList").GetValue(f)
             Assert.Equal(1, Field(f, "miTempIndex").GetValue(f))
             Assert.Equal(2, list.Length)
