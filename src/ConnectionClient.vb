@@ -481,8 +481,7 @@ Friend Class ConnectionClient
 						If clientConnection Is Nothing Then
 							disconnectClient = Nothing
 						Else
-							Dim disconnectBuffer(clientConnection.Length - 1) As Boolean
-							disconnectClient = disconnectBuffer
+							ReDim Preserve disconnectClient(clientConnection.Length - 1)
 						End If
 						
 						Try	' Send server response to the client.
@@ -542,20 +541,7 @@ Friend Class ConnectionClient
 						
 						' Enable Connect and Disconnect button
 						If Not winServer Is Nothing Then
-							With winServer
-								If OkToConnect() = True Then        '  Add or delete servers.
-									If .btnConnect.Enabled = False Then .btnConnect.Enabled = True
-								ElseIf .btnConnect.Enabled <> False Then
-									.btnConnect.Enabled = False
-								End If
-								If onlineList Is Nothing AndAlso linkServerList Is Nothing Then        '  Disconnect
-									If .btnDisconnect.Enabled <> False Then .btnDisconnect.Enabled = False
-									If .mniTooConList.Enabled <> False Then .mniTooConList.Enabled = False
-								Else
-									If .btnDisconnect.Enabled = False Then .btnDisconnect.Enabled = True
-									If .mniTooConList.Enabled = False Then .mniTooConList.Enabled = True
-								End If
-							End With
+							Try : winServer.Invoke(New MethodInvoker(AddressOf UpdateServerButtons)) : Catch : End Try
 						End If
 						
 						j = 0
@@ -570,11 +556,13 @@ Friend Class ConnectionClient
 									(clientConnection(i).socketStream IsNot Nothing) Then
 								
 								Try
-									With clientConnection(i)
-										.sendMsg = New InstantMessage(.connectID, MessageType.ListUpdateRequest)
-										.sendMsg.msgListUpdateRequest.addEntryList = idList
-										.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
-									End With
+									SyncLock clientConnection(i)
+										With clientConnection(i)
+											.sendMsg = New InstantMessage(.connectID, MessageType.ListUpdateRequest)
+											.sendMsg.msgListUpdateRequest.addEntryList = idList
+											.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
+										End With
+									End SyncLock
 								Catch Except As Exception
 									If errMsgOn = True Then
 										MessageBox.Show(Decrypt("M>EQvO\IMhcfB=NnuBCbzfc^YvwBTMB=qoyhFiavpLEIZqwgrXLXKtg`UlaKgpRLRsBndOA@qdH]v[", String.Empty, String.Empty, vbNullString) & Except.Message)
@@ -838,15 +826,17 @@ Friend Class ConnectionClient
 																				If String.Equals(rcvHostName.ToLower, conHostName.ToLower) AndAlso String.Equals(rcvIP, conIP) Then
 								
 																					Try
-																						With clientConnection(l)
-																							If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
-																								.receiveMsg.msgID = New ID(receiveMsg.msgID)
-																								.sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
-																								.sendMsg.msgSendRequest.content = tmpStr
-																								.sendMsg.msgSendRequest.receiverList = idShortList
-																								.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
-																							End If
-																						End With
+																						SyncLock clientConnection(l)
+																							With clientConnection(l)
+																								If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
+																									.receiveMsg.msgID = New ID(receiveMsg.msgID)
+																									.sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
+																									.sendMsg.msgSendRequest.content = tmpStr
+																									.sendMsg.msgSendRequest.receiverList = idShortList
+																									.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
+																								End If
+																							End With
+																						End SyncLock
 																					Catch Except As Exception
 																						statusStr = Except.Message
 																						If errMsgOn = True Then
@@ -874,15 +864,17 @@ Friend Class ConnectionClient
 																							String.Equals(rcvServerHostName.ToLower, conHostName.ToLower) AndAlso _
 																							String.Equals(rcvConnectIP, conIP) Then
 																						Try
-																							With clientConnection(l)
-																								If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
-																									.receiveMsg.msgID = New ID(receiveMsg.msgID)
-																									.sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
-																									.sendMsg.msgSendRequest.content = tmpStr
-																									.sendMsg.msgSendRequest.receiverList = idShortList
-																									.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
-																								End If
-																							End With
+																							SyncLock clientConnection(l)
+																								With clientConnection(l)
+																									If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
+																										.receiveMsg.msgID = New ID(receiveMsg.msgID)
+																										.sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
+																										.sendMsg.msgSendRequest.content = tmpStr
+																										.sendMsg.msgSendRequest.receiverList = idShortList
+																										.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
+																									End If
+																								End With
+																							End SyncLock
 																						Catch Except As Exception
 																							statusStr = Except.Message
 																							If errMsgOn = True Then
@@ -912,15 +904,17 @@ Friend Class ConnectionClient
 																							String.Equals(entryLinkIP, conIP) AndAlso entryLinkIP.Length > 0 Then
 								
 																						Try
-																							With clientConnection(l)
-																								If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
-																									.receiveMsg.msgID = New ID(receiveMsg.msgID)
-																									.sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
-																									.sendMsg.msgSendRequest.content = tmpStr
-																									.sendMsg.msgSendRequest.receiverList = idShortList
-																									.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
-																								End If
-																							End With
+																							SyncLock clientConnection(l)
+																								With clientConnection(l)
+																									If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
+																										.receiveMsg.msgID = New ID(receiveMsg.msgID)
+																										.sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
+																										.sendMsg.msgSendRequest.content = tmpStr
+																										.sendMsg.msgSendRequest.receiverList = idShortList
+																										.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
+																									End If
+																								End With
+																							End SyncLock
 																						Catch Except As Exception
 																							statusStr = Except.Message
 																							If errMsgOn = True Then
@@ -1434,11 +1428,13 @@ Friend Class ConnectionClient
 															If (i <> listIndex) AndAlso Not clientConnection(i) Is Nothing AndAlso Not clientConnection(i).connectID Is Nothing AndAlso _
 																	(Not clientConnection(i).socketStream Is Nothing) Then
 																Try
-																	With clientConnection(i)
-																		.sendMsg = New InstantMessage(.connectID, MessageType.OnlineListResponse)
-																		.sendMsg.msgOnlineListResponse.onlineList = idList
-																		.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
-																	End With
+																	SyncLock clientConnection(i)
+																		With clientConnection(i)
+																			.sendMsg = New InstantMessage(.connectID, MessageType.OnlineListResponse)
+																			.sendMsg.msgOnlineListResponse.onlineList = idList
+																			.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
+																		End With
+																	End SyncLock
 																Catch Except As Exception
 																	If errMsgOn = True Then
 																		MessageBox.Show(Decrypt("M>EQvO\IMhcfB=NnuBCbzfc^YvwBTMB=qoyhFiavpLEIZqwgrXLXKtg`UlaKgpRLRsBndOA@qdH]v[", String.Empty, String.Empty, vbNullString) & Except.Message)
@@ -1662,12 +1658,14 @@ Friend Class ConnectionClient
 														If (i <> listIndex) AndAlso Not clientConnection(i) Is Nothing AndAlso Not clientConnection(i).connectID Is Nothing AndAlso _
 																(Not clientConnection(i).socketStream Is Nothing) Then
 															Try
-																With clientConnection(i)
-																	.sendMsg = New InstantMessage(.connectID, MessageType.ListUpdateRequest)
-																	.sendMsg.msgListUpdateRequest.addEntryList = idList
-																	.sendMsg.msgListUpdateRequest.removeEntryList = removeList
-																	.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
-																End With
+																SyncLock clientConnection(i)
+																	With clientConnection(i)
+																		.sendMsg = New InstantMessage(.connectID, MessageType.ListUpdateRequest)
+																		.sendMsg.msgListUpdateRequest.addEntryList = idList
+																		.sendMsg.msgListUpdateRequest.removeEntryList = removeList
+																		.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
+																	End With
+																End SyncLock
 															Catch Except As Exception
 																If errMsgOn = True Then
 																	MessageBox.Show(Decrypt("M>EQvO\IMhcfB=NnuBCbzfc^YvwBTMB=qoyhFiavpLEIZqwgrXLXKtg`UlaKgpRLRsBndOA@qdH]v[", String.Empty, String.Empty, vbNullString) & Except.Message)
@@ -1723,7 +1721,7 @@ Friend Class ConnectionClient
 				
 				End If
 			
-				If Not winServer Is Nothing Then	' Display status message on server message window.
+				If Not winServer Is Nothing AndAlso connectID IsNot Nothing Then	' Display status message on server message window.
 					userName = connectID.name
 					If userName.Length = 0 Then userName = connectID.hostName
 					If userName.Length = 0 Then userName = connectID.IP.ToString
@@ -1972,11 +1970,13 @@ Friend Class ConnectionClient
 										disconnectClient(i) = False AndAlso (Not clientConnection(i).socketStream Is Nothing) Then
 												
 									Try
-										With clientConnection(i)
-											.sendMsg = New InstantMessage(.connectID, MessageType.ListUpdateRequest)
-											.sendMsg.msgListUpdateRequest.removeEntryList = removeList
-											.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
-										End With
+										SyncLock clientConnection(i)
+											With clientConnection(i)
+												.sendMsg = New InstantMessage(.connectID, MessageType.ListUpdateRequest)
+												.sendMsg.msgListUpdateRequest.removeEntryList = removeList
+												.netWriter.Write(.sendMsg.GetMsgStr) : .netWriter.Flush()
+											End With
+										End SyncLock
 									Catch Except As Exception
 										If errMsgOn = True Then
 											MessageBox.Show(Decrypt("hR^FAGSsI<NKqEumTEZZdFWoz]yafhNEL<ecKjKldaaRRqYZYthIR^uXYGhyUgYEilEZ\agB=s?]D[", String.Empty, String.Empty, vbNullString) & Except.Message)
@@ -2096,5 +2096,23 @@ Friend Class ConnectionClient
 			System.GC.Collect()
 		
 		End Try
+	End Sub
+
+	Private Sub UpdateServerButtons()
+		If winServer Is Nothing Then Return
+		With winServer
+			If OkToConnect() = True Then        '  Add or delete servers.
+				If .btnConnect.Enabled = False Then .btnConnect.Enabled = True
+			ElseIf .btnConnect.Enabled <> False Then
+				.btnConnect.Enabled = False
+			End If
+			If onlineList Is Nothing AndAlso linkServerList Is Nothing Then        '  Disconnect
+				If .btnDisconnect.Enabled <> False Then .btnDisconnect.Enabled = False
+				If .mniTooConList.Enabled <> False Then .mniTooConList.Enabled = False
+			Else
+				If .btnDisconnect.Enabled = False Then .btnDisconnect.Enabled = True
+				If .mniTooConList.Enabled = False Then .mniTooConList.Enabled = True
+			End If
+		End With
 	End Sub
 End Class
