@@ -17,6 +17,8 @@ Friend Class ConnectionServer
     Private mMreDisconnect As Threading.ManualResetEvent
 
     Private mReadStr As String
+    Private mReadFailed As Boolean
+    Private Shared ReadOnly mListLock As New Object
 
     Friend Property args() As Object()
 
@@ -216,6 +218,8 @@ Friend Class ConnectionServer
         Try
             readStr = netReader.ReadString()
         Catch expErr As Exception
+            mReadFailed = True
+            If errMsgOn Then MessageBox.Show(expErr.Message)
         End Try
 
     End Sub
@@ -293,13 +297,14 @@ Friend Class ConnectionServer
                 End Try
 
                 readStr = String.Empty
+                mReadFailed = False
                 Dim iCount, iThrd, iIter As Integer
                 iThrd = 10
                 iIter = 0
                 iCount = timeCount
                 Dim bRead As Boolean = False
 
-                While readStr.Length = 0 AndAlso iIter <= iThrd
+                While readStr.Length = 0 AndAlso iIter <= iThrd AndAlso Not mReadFailed
 
                     If iCount <> timeCount Then
                         iCount = timeCount
@@ -1065,18 +1070,20 @@ Friend Class ConnectionServer
 
                                                                                     Try
 
-                                                                                        With clientConnection(jIdx)
+                                                                                        SyncLock clientConnection(jIdx)
+                                                                                            With clientConnection(jIdx)
 
-                                                                                            If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
-                                                                                                .receiveMsg.msgID = New ID(receiveMsg.msgID)
-                                                                                                .sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
-                                                                                                .sendMsg.msgSendRequest.content = rcvStr
-                                                                                                .sendMsg.msgSendRequest.receiverList = linkOnList
-                                                                                                .netWriter.Write(.sendMsg.GetMsgStr)
-                                                                                                .netWriter.Flush()
-                                                                                            End If
+                                                                                                If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
+                                                                                                    .receiveMsg.msgID = New ID(receiveMsg.msgID)
+                                                                                                    .sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
+                                                                                                    .sendMsg.msgSendRequest.content = rcvStr
+                                                                                                    .sendMsg.msgSendRequest.receiverList = linkOnList
+                                                                                                    .netWriter.Write(.sendMsg.GetMsgStr)
+                                                                                                    .netWriter.Flush()
+                                                                                                End If
 
-                                                                                        End With
+                                                                                            End With
+                                                                                        End SyncLock
 
                                                                                     Catch expErr As Exception
                                                                                         errNote = expErr.Message
@@ -1116,18 +1123,20 @@ Friend Class ConnectionServer
 
                                                                                         Try
 
-                                                                                            With clientConnection(jIdx)
+                                                                                            SyncLock clientConnection(jIdx)
+                                                                                                With clientConnection(jIdx)
 
-                                                                                                If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
-                                                                                                    .receiveMsg.msgID = New ID(receiveMsg.msgID)
-                                                                                                    .sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
-                                                                                                    .sendMsg.msgSendRequest.content = rcvStr
-                                                                                                    .sendMsg.msgSendRequest.receiverList = linkOnList
-                                                                                                    .netWriter.Write(.sendMsg.GetMsgStr)
-                                                                                                    .netWriter.Flush()
-                                                                                                End If
+                                                                                                    If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
+                                                                                                        .receiveMsg.msgID = New ID(receiveMsg.msgID)
+                                                                                                        .sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
+                                                                                                        .sendMsg.msgSendRequest.content = rcvStr
+                                                                                                        .sendMsg.msgSendRequest.receiverList = linkOnList
+                                                                                                        .netWriter.Write(.sendMsg.GetMsgStr)
+                                                                                                        .netWriter.Flush()
+                                                                                                    End If
 
-                                                                                            End With
+                                                                                                End With
+                                                                                            End SyncLock
 
                                                                                         Catch expErr As Exception
                                                                                             errNote = expErr.Message
@@ -1170,18 +1179,20 @@ Friend Class ConnectionServer
 
                                                                                         Try
 
-                                                                                            With clientConnection(jIdx)
+                                                                                            SyncLock clientConnection(jIdx)
+                                                                                                With clientConnection(jIdx)
 
-                                                                                                If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
-                                                                                                    .receiveMsg.msgID = New ID(receiveMsg.msgID)
-                                                                                                    .sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
-                                                                                                    .sendMsg.msgSendRequest.content = rcvStr
-                                                                                                    .sendMsg.msgSendRequest.receiverList = linkOnList
-                                                                                                    .netWriter.Write(.sendMsg.GetMsgStr)
-                                                                                                    .netWriter.Flush()
-                                                                                                End If
+                                                                                                    If Not receiveMsg.msgID Is Nothing AndAlso Not .socketStream Is Nothing Then
+                                                                                                        .receiveMsg.msgID = New ID(receiveMsg.msgID)
+                                                                                                        .sendMsg = New InstantMessage(.receiveMsg.msgID, MessageType.SendRequest)
+                                                                                                        .sendMsg.msgSendRequest.content = rcvStr
+                                                                                                        .sendMsg.msgSendRequest.receiverList = linkOnList
+                                                                                                        .netWriter.Write(.sendMsg.GetMsgStr)
+                                                                                                        .netWriter.Flush()
+                                                                                                    End If
 
-                                                                                            End With
+                                                                                                End With
+                                                                                            End SyncLock
 
                                                                                         Catch expErr As Exception
                                                                                             errNote = expErr.Message
@@ -1642,10 +1653,13 @@ Friend Class ConnectionServer
 
                                                 If serverMode Then
 
+                                                    SyncLock mListLock
+                                                    lwCount = 0
+
                                                     While onlineListBusy OrElse listUpdateBusy
                                                         lwCount += 1
 
-                                                        If lwCount = 10000000000 Then
+                                                        If lwCount >= 10000000000 Then
 
                                                             If onlineListBusy Then onlineListBusy = False
                                                             If listUpdateBusy Then listUpdateBusy = False
@@ -1655,6 +1669,7 @@ Friend Class ConnectionServer
                                                     End While
 
                                                     onlineListBusy = True
+                                                    Dim prevOnList() As ID = onlineList
 
                                                     Try
                                                         Dim newUpdate As Boolean = False
@@ -2148,12 +2163,14 @@ Friend Class ConnectionServer
 
                                                                     Try
 
-                                                                        With clientConnection(iIdx)
-                                                                            .sendMsg = New InstantMessage(.connectID, MessageType.OnlineListResponse)
-                                                                            .sendMsg.msgOnlineListResponse.onlineList = newOnList
-                                                                            .netWriter.Write(.sendMsg.GetMsgStr)
-                                                                            .netWriter.Flush()
-                                                                        End With
+                                                                        SyncLock clientConnection(iIdx)
+                                                                            With clientConnection(iIdx)
+                                                                                .sendMsg = New InstantMessage(.connectID, MessageType.OnlineListResponse)
+                                                                                .sendMsg.msgOnlineListResponse.onlineList = newOnList
+                                                                                .netWriter.Write(.sendMsg.GetMsgStr)
+                                                                                .netWriter.Flush()
+                                                                            End With
+                                                                        End SyncLock
 
                                                                     Catch expErr As Exception
 
@@ -2198,9 +2215,12 @@ Friend Class ConnectionServer
                                                         End If
 
                                                     Catch expErr As Exception
+                                                        onlineList = prevOnList
+                                                        If errMsgOn Then MessageBox.Show(expErr.Message)
                                                     End Try
 
                                                     onlineListBusy = False
+                                                    End SyncLock
                                                     mreConnect.Set()
 
                                                 Else
@@ -2270,6 +2290,7 @@ Friend Class ConnectionServer
 
                                             If Not connected Then Exit Select
                                             lwCount = 0
+                                            SyncLock mListLock
 
                                             While onlineListBusy OrElse listUpdateBusy
 
@@ -2393,13 +2414,13 @@ Friend Class ConnectionServer
 
                                                                     Next
 
-                                                                    If Not bFound Then
-                                                                        ReDim Preserve onlineList(newIdx)
-                                                                        onlineList(newIdx) = New ID(receiveMsg.msgListUpdateRequest.addEntryList(iIdx))
-                                                                        newIdx += 1
-                                                                        If Not bNewUpdate Then bNewUpdate = True
-                                                                    End If
+                                                                End If
 
+                                                                If Not bFound Then
+                                                                    ReDim Preserve onlineList(newIdx)
+                                                                    onlineList(newIdx) = New ID(receiveMsg.msgListUpdateRequest.addEntryList(iIdx))
+                                                                    newIdx += 1
+                                                                    If Not bNewUpdate Then bNewUpdate = True
                                                                 End If
 
                                                             End If
@@ -2543,7 +2564,7 @@ Friend Class ConnectionServer
 
                                                             If Not receiveMsg.msgListUpdateRequest.removeEntryList(iIdx) Is Nothing AndAlso _
                                                                 Not receiveMsg.msgListUpdateRequest.removeEntryList(iIdx).IP Is Nothing AndAlso _
-                                                                Not receiveMsg.msgListUpdateRequest.removeEntryList(iIdx).IP Is Nothing Then
+                                                                Not receiveMsg.msgListUpdateRequest.removeEntryList(iIdx).connectToIP Is Nothing Then
                                                                 ReDim Preserve removeEntryList(newIdx)
                                                                 removeEntryList(newIdx) = New ID(receiveMsg.msgListUpdateRequest.removeEntryList(iIdx))
 
@@ -2603,13 +2624,15 @@ Friend Class ConnectionServer
 
                                                             Try
 
-                                                                With clientConnection(iIdx)
-                                                                    .sendMsg = New InstantMessage(.connectID, MessageType.ListUpdateRequest)
-                                                                    .sendMsg.msgListUpdateRequest.addEntryList = newOnList
-                                                                    .sendMsg.msgListUpdateRequest.removeEntryList = removeEntryList
-                                                                    .netWriter.Write(.sendMsg.GetMsgStr)
-                                                                    .netWriter.Flush()
-                                                                End With
+                                                                SyncLock clientConnection(iIdx)
+                                                                    With clientConnection(iIdx)
+                                                                        .sendMsg = New InstantMessage(.connectID, MessageType.ListUpdateRequest)
+                                                                        .sendMsg.msgListUpdateRequest.addEntryList = newOnList
+                                                                        .sendMsg.msgListUpdateRequest.removeEntryList = removeEntryList
+                                                                        .netWriter.Write(.sendMsg.GetMsgStr)
+                                                                        .netWriter.Flush()
+                                                                    End With
+                                                                End SyncLock
 
                                                             Catch expErr As Exception
 
@@ -2656,9 +2679,11 @@ Friend Class ConnectionServer
                                                 End If
 
                                             Catch expErr As Exception
+                                                If errMsgOn Then MessageBox.Show(expErr.Message)
                                             End Try
 
                                             listUpdateBusy = False
+                                            End SyncLock
 
                                         Case MessageType.ListUpdateResponse
 
@@ -2959,12 +2984,14 @@ Friend Class ConnectionServer
 
                                     Try
 
-                                        With clientConnection(iIdx)
-                                            .sendMsg = New InstantMessage(.connectID, MessageType.ListUpdateRequest)
-                                            .sendMsg.msgListUpdateRequest.removeEntryList = removeEntryList
-                                            .netWriter.Write(.sendMsg.GetMsgStr)
-                                            .netWriter.Flush()
-                                        End With
+                                        SyncLock clientConnection(iIdx)
+                                            With clientConnection(iIdx)
+                                                .sendMsg = New InstantMessage(.connectID, MessageType.ListUpdateRequest)
+                                                .sendMsg.msgListUpdateRequest.removeEntryList = removeEntryList
+                                                .netWriter.Write(.sendMsg.GetMsgStr)
+                                                .netWriter.Flush()
+                                            End With
+                                        End SyncLock
 
                                     Catch expErr As Exception
 

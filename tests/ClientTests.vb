@@ -42,8 +42,10 @@ Public Class ClientTests
         Assert.False(OkToConnect())
     End Sub
 
-    ' A server on loopback that answers the first login with the given result.
-    Private Shared Function LogIn(result As ResultType, ByRef request As InstantMessage) As Boolean
+    Private Shared onlineBeforeStop() As ID
+
+    ' A server on loopback that answers the first login with the given result, then sends update.
+    Private Shared Function LogIn(result As ResultType, ByRef request As InstantMessage, Optional update As InstantMessage = Nothing) As Boolean
         serverMode = False
         appExit = False
         homeSite = "site"
@@ -68,7 +70,9 @@ Public Class ClientTests
                                          Dim writer As New BinaryWriter(stream)
                                          writer.Write(answer.GetMsgStr())
                                          writer.Flush()
+                                         If update IsNot Nothing Then writer.Write(update.GetMsgStr()) : writer.Flush()
                                          Thread.Sleep(500)
+                                         onlineBeforeStop = onlineList
                                          writer.Write(Hash("Server Stops") & ControlChars.NullChar)
                                          writer.Flush()
                                          Thread.Sleep(500)
@@ -89,13 +93,19 @@ Public Class ClientTests
     <Fact>
     Public Sub ConnectLogsInWithTheServerPassword()
         Dim request As InstantMessage = Nothing
-        Assert.True(LogIn(ResultType.Accept, request))
+        onlineList = Nothing
+        clientPrefs = New Preferences()
+        Dim update As New InstantMessage(ServerTests.NewID("srv", "srvhost", "127.0.0.1"), MessageType.ListUpdateRequest)
+        update.msgListUpdateRequest.addEntryList = {ServerTests.NewID("carl", "pc3", "10.0.0.3")}
+        Assert.True(LogIn(ResultType.Accept, request, update))
         Assert.Equal(MessageType.LoginRequest, request.msgType)
         Assert.Equal("alice", request.msgID.name)
         Assert.Equal("pw", request.msgLoginRequest.pwd)
         Assert.Equal("127.0.0.1", request.msgID.IP.ToString())
         Dim status As String = String.Join("|", winClient.lvwStatusDisp.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
         Assert.Contains("srv!", status)
+        ' A user the server announces is added to the still empty online list.
+        Assert.Equal("carl", onlineBeforeStop.Single().name)
     End Sub
 
     <Fact>
