@@ -175,6 +175,7 @@ Friend Class Connector
                      End If
 
                      remoteEndPoint = New IPEndPoint(remoteServer.IP, remoteServer.port)
+                     If Not (connectorSocket Is Nothing) Then connectorSocket.Close()
                      connectorSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
 
                      '/// Socket Bind. ///
