@@ -492,7 +492,7 @@ Friend Class InstantMessage
            parseStr = msgText.Substring(ii, indE - ii)
            fieldStr = Decrypt(parseStr, String.Empty, homeSite, decryptKey)
            If String.Equals(fieldStr, "True") Then
-            msgID.directConnect = False
+            msgID.directConnect = True
            Else
             msgID.directConnect = False
            End If
@@ -976,7 +976,7 @@ Friend Class InstantMessage
                     parseStr = msgText.Substring(ii, indE - ii)
                     fieldStr = Decrypt(parseStr, String.Empty, homeSite, decryptKey)
                     If String.Equals(fieldStr, "True") Then
-                     msgSendRequest.receiverList(iii).directConnect = False
+                     msgSendRequest.receiverList(iii).directConnect = True
                     End If
                     ii = indE + rE3Tag.Length
                    End If
@@ -1306,7 +1306,7 @@ Friend Class InstantMessage
                     parseStr = msgText.Substring(ii, indE - ii)
                     fieldStr = Decrypt(parseStr, String.Empty, homeSite, decryptKey)
                     If String.Equals(fieldStr, "True") Then
-                     msgSendResponse.receiverList(iii).userID.directConnect = False
+                     msgSendResponse.receiverList(iii).userID.directConnect = True
                     End If
                     ii = indE + rE3Tag.Length
                    End If
@@ -1725,7 +1725,7 @@ Friend Class InstantMessage
                     parseStr = msgText.Substring(ii, indE - ii)
                     fieldStr = Decrypt(parseStr, String.Empty, homeSite, decryptKey)
                     If String.Equals(fieldStr, "True") Then
-                     msgOnlineListResponse.onlineList(iii).directConnect = False
+                     msgOnlineListResponse.onlineList(iii).directConnect = True
                     End If
                     ii = indE + rE3Tag.Length
                    End If
@@ -2034,7 +2034,7 @@ Friend Class InstantMessage
                     parseStr = msgText.Substring(ii, indE - ii)
                     fieldStr = Decrypt(parseStr, String.Empty, homeSite, decryptKey)
                     If String.Equals(fieldStr, "True") Then
-                     msgListUpdateRequest.addEntryList(iii).directConnect = False
+                     msgListUpdateRequest.addEntryList(iii).directConnect = True
                     End If
                     ii = indE + rE3Tag.Length
                    End If
@@ -2338,7 +2338,7 @@ Friend Class InstantMessage
                     parseStr = msgText.Substring(ii, indE - ii)
                     fieldStr = Decrypt(parseStr, String.Empty, homeSite, decryptKey)
                     If String.Equals(fieldStr, "True") Then
-                     msgListUpdateRequest.removeEntryList(iii).directConnect = False
+                     msgListUpdateRequest.removeEntryList(iii).directConnect = True
                     End If
                     ii = indE + rE3Tag.Length
                    End If
