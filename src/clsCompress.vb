@@ -105,7 +105,7 @@
 
             ' Create initial character Occurrences table loop
             For iVal = 0 To iLenInStr - 1
-                iGetChar = Asc(sInStr.Substring(iVal, 1))
+                iGetChar = AscW(sInStr.Substring(iVal, 1))
                 If iPosIndex > 0 Then
                     iGetPos = -1
                     ' Search for the character in the Occurrences table
@@ -154,7 +154,7 @@
 
             ' Set compressed string
             For iVal = 0 To iLenInStr - 1
-                iGetChar = Asc(sInStr.Substring(iVal, 1))
+                iGetChar = AscW(sInStr.Substring(iVal, 1))
 
                 iGetPos = -1
                 ' Search for the character in the Occurrences table
@@ -375,7 +375,7 @@
                         ' Reaching iOutLen - 1 zeros means the last-rank code, which has no
                         ' closing one. With three entries, 00 decodes to cTable(2).
                         iLoop += 1
-                        sOutStr.Append(Chr(cTable(iOutLen - 1).charValue))
+                        sOutStr.Append(ChrW(cTable(iOutLen - 1).charValue))
                         iCountPos = 0
                     End If
                 ElseIf String.Equals(sValue, "1") Then
@@ -384,7 +384,7 @@
                     iCountPos += 1
                     iLoop += 1
                     ' Decompress string
-                    sOutStr.Append(Chr(cTable(iCountPos - 1).charValue))
+                    sOutStr.Append(ChrW(cTable(iCountPos - 1).charValue))
                     iCountPos = 0
                 End If
                 iOutLoop += 1
