@@ -61,7 +61,7 @@ Friend Class clsUndoList
                 Exit Sub
             End If
 
-            toList = New clsUndoList
+            If toList Is Nothing Then toList = New clsUndoList
             Dim iLen As Integer = frList.length
 
             If iLen > 0 Then
@@ -144,6 +144,8 @@ Friend Class clsUndoList
                         entry(iInd) = New UndoEntry
                         Me.CopyEntry(entry(iInd), newEntry(iInd))
                     Next iInd
+                Else
+                    mEntry = Nothing
                 End If
             End If
 
@@ -254,8 +256,8 @@ Friend Class clsUndoList
                 Return False
             Else
                 ' Find out if text has changed
-                sFrStr = String.Intern(elemCurr.textStr)
-                sToStr = String.Intern(element.textStr)
+                sFrStr = elemCurr.textStr
+                sToStr = element.textStr
 
                 If sFrStr.Length = sToStr.Length Then
 
@@ -339,7 +341,7 @@ Friend Class clsUndoList
                             Next
                             iStrLen = iToChanges - iFrChanges
                             For i = iFrChanges To 1 Step -1
-                                If i > iStartPos Then
+                                If i >= iStartPos Then
                                     sFr1Char = sFrStr.Substring(i - 1, 1)
                                     sFr2Char = sToStr.Substring(i + iStrLen - 1, 1)
 
