@@ -242,7 +242,7 @@ Friend Class frmAbout
                 ' Shell returns the started process ID without waiting. Zero, or a program Shell
                 ' cannot start, is treated as failure and reported.
                 Try
-                    iRet = Shell(sExepath, AppWinStyle.MaximizedFocus, False, -1)
+                    iRet = Shell(Chr(34) & sExepath & Chr(34), AppWinStyle.MaximizedFocus, False, -1)
                 Catch exShell As Exception
                     iRet = 0
                 End Try
