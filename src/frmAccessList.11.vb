@@ -29,7 +29,7 @@ Partial Friend Class frmAccessList
 
             'UPGRADE_WARNING: IsNumeric has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
             If IsNumeric(frIP1) Then
-                If CInt(frIP1) > 0 Then
+                If CInt(frIP1) <> 0 Then
                     origVal = CType(frIP1, Integer)
                     If String.Equals(frIP1.Substring(0, 1), "0") OrElse origVal < 0 OrElse origVal > 255 Then
                         If origVal < 0 Then
@@ -52,7 +52,7 @@ Partial Friend Class frmAccessList
                         End With
                     End If
                 ElseIf frIP1.Trim.Length > 1 Then
-                    ' Here the value is zero or below, and the round trip through Integer drops
+                    ' Here the value is zero, and the round trip through Integer drops
                     ' the extra zeros, so "00" or "000" becomes "0".
                     fromStringToColorReturnValue = CType(frIP1, Integer)
                     frIP1 = fromStringToColorReturnValue.ToString
@@ -217,9 +217,9 @@ Partial Friend Class frmAccessList
             End If
 
             ' A zero typed into a part that already holds text is decided here. If the text is not
-            ' a whole number, as with a wildcard, CInt throws, the catch ends the handler and the
-            ' zero is let through.
-            If (Me.tbxAcceptFrIP1.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0")) Then
+            ' a whole number, as with a wildcard, this check is skipped and the zero is let
+            ' through.
+            If (Me.tbxAcceptFrIP1.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") AndAlso IsNumeric(Me.tbxAcceptFrIP1.Text)) Then
                 If (CInt(Me.tbxAcceptFrIP1.Text) > 0) Then
                     ' With only part of the text selected, a zero with the caret at position 0
                     ' would become a leading zero, so it is refused.
@@ -255,12 +255,12 @@ Partial Friend Class frmAccessList
             End If
 
             ' KeyPress fires before the typed character reaches the box, so the address written to
-            ' each selected row is built from the text as it stood before this key. The
+            ' each selected row is built from the text as it will stand after this key. The
             ' single-selection case is left to TextChanged, which sees the finished text.
             y = Me.lvwAcceptList.SelectedItems.Count
             If y > 1 Then
 
-                frIP1 = tbxAcceptFrIP1.Text.Trim
+                frIP1 = TextAfterKey(tbxAcceptFrIP1, e.KeyChar).Trim
                 frIP2 = tbxAcceptFrIP2.Text.Trim
                 frIP3 = tbxAcceptFrIP3.Text.Trim
                 frIP4 = tbxAcceptFrIP4.Text.Trim
@@ -476,7 +476,7 @@ Partial Friend Class frmAccessList
                 End If
             End If
 
-            If (Me.tbxAcceptFrIP2.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0")) Then
+            If (Me.tbxAcceptFrIP2.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") AndAlso IsNumeric(Me.tbxAcceptFrIP2.Text)) Then
                 If (CInt(Me.tbxAcceptFrIP2.Text) > 0) Then
                     If Me.tbxAcceptFrIP2.SelectionLength < Me.tbxAcceptFrIP2.TextLength Then
                         If Me.tbxAcceptFrIP2.SelectionStart = 0 Then
@@ -522,7 +522,7 @@ Partial Friend Class frmAccessList
             If y > 1 Then
 
                 frIP1 = tbxAcceptFrIP1.Text.Trim
-                frIP2 = tbxAcceptFrIP2.Text.Trim
+                frIP2 = TextAfterKey(tbxAcceptFrIP2, e.KeyChar).Trim
                 frIP3 = tbxAcceptFrIP3.Text.Trim
                 frIP4 = tbxAcceptFrIP4.Text.Trim
 
@@ -547,4 +547,19 @@ Partial Friend Class frmAccessList
         Catch ex As Exception
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Returns the text the box will hold once the key being pressed has taken effect.
+    ''' </summary>
+    Private Function TextAfterKey(ByVal box As System.Windows.Forms.TextBoxBase, ByVal keyChar As Char) As String
+        Dim start As Integer = box.SelectionStart
+        Dim result As String = box.Text
+        If keyChar = ControlChars.Back AndAlso box.SelectionLength = 0 Then
+            If start > 0 Then result = result.Remove(start - 1, 1)
+        ElseIf keyChar = ControlChars.Back OrElse Not Char.IsControl(keyChar) Then
+            result = result.Remove(start, box.SelectionLength)
+            If keyChar <> ControlChars.Back Then result = If(result.Length < box.MaxLength, result.Insert(start, keyChar.ToString), box.Text)
+        End If
+        Return result
+    End Function
 End Class
