@@ -183,7 +183,7 @@ Partial Friend Class frmAccessList
             ' A zero typed into a part that already has text is checked so that no leading zero
             ' forms. With a positive value and the caret at the start, the zero is rejected: "5"
             ' cannot become "05".
-            If tbxAcceptFrIP3.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") Then
+            If tbxAcceptFrIP3.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") AndAlso IsNumeric(tbxAcceptFrIP3.Text) Then
                 If CInt(tbxAcceptFrIP3.Text) > 0 Then
                     If tbxAcceptFrIP3.SelectionLength < tbxAcceptFrIP3.TextLength Then
                         If tbxAcceptFrIP3.SelectionStart = 0 Then
@@ -228,14 +228,14 @@ Partial Friend Class frmAccessList
             End If
 
             ' KeyPress fires before the typed character reaches Text. So with several rows
-            ' selected, every selected row gets the address as it stood before this key.
+            ' selected, every selected row gets the address as it will stand after this key.
             ' TextChanged handles a single selection only, so multi-row edits are written only
             ' here.
             Dim selIp As Integer = lvwAcceptList.SelectedItems.Count
             If selIp > 1 Then
                 Dim tmpIp1 As String = tbxAcceptFrIP1.Text.Trim()
                 Dim tmpIp2 As String = tbxAcceptFrIP2.Text.Trim()
-                Dim tmpIp3 As String = tbxAcceptFrIP3.Text.Trim()
+                Dim tmpIp3 As String = TextAfterKey(tbxAcceptFrIP3, e.KeyChar).Trim()
                 Dim tmpIp4 As String = tbxAcceptFrIP4.Text.Trim()
                 Dim tmpIP As String = String.Intern(String.Concat(tmpIp1, ".", tmpIp2, ".", tmpIp3, ".", tmpIp4))
                 If String.Equals(tmpIP, "...") Then tmpIP = String.Empty
@@ -419,7 +419,7 @@ Partial Friend Class frmAccessList
             End If
 
             ' Zero handling matches the third part, but focus moves on to the first "to" part.
-            If tbxAcceptFrIP4.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") Then
+            If tbxAcceptFrIP4.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") AndAlso IsNumeric(tbxAcceptFrIP4.Text) Then
                 If CInt(tbxAcceptFrIP4.Text) > 0 Then
                     If tbxAcceptFrIP4.SelectionLength < tbxAcceptFrIP4.TextLength Then
                         If tbxAcceptFrIP4.SelectionStart = 0 Then
@@ -460,13 +460,13 @@ Partial Friend Class frmAccessList
                 Exit Sub
             End If
 
-            ' As in the third part, the multi-row write uses the text from before this keystroke.
+            ' As in the third part, the multi-row write uses the text as it will stand after this keystroke.
             Dim selIp As Integer = lvwAcceptList.SelectedItems.Count
             If selIp > 1 Then
                 Dim tmpIp1 As String = tbxAcceptFrIP1.Text.Trim()
                 Dim tmpIp2 As String = tbxAcceptFrIP2.Text.Trim()
                 Dim tmpIp3 As String = tbxAcceptFrIP3.Text.Trim()
-                Dim tmpIp4 As String = tbxAcceptFrIP4.Text.Trim()
+                Dim tmpIp4 As String = TextAfterKey(tbxAcceptFrIP4, e.KeyChar).Trim()
                 Dim tmpIP As String = String.Intern(String.Concat(tmpIp1, ".", tmpIp2, ".", tmpIp3, ".", tmpIp4))
                 If String.Equals(tmpIP, "...") Then tmpIP = String.Empty
                 For i As Integer = 0 To selIp - 1
