@@ -252,9 +252,9 @@ Partial Friend Class frmAccessList
             ' Don't allow 0 as leading digit if char by 0 will result in a 
             ' value > 255 even for the first character
             ' Eg. 320=3+"2"+"0"
-            If (tbxAcceptToIP1.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0")) Then
-                ' If the text holds a "*" or "#", CInt throws here; the empty Catch then leaves
-                ' e.Handled False, so the 0 is typed.
+            If (tbxAcceptToIP1.TextLength > 0 AndAlso IsNumeric(tbxAcceptToIP1.Text) AndAlso String.Equals(e.KeyChar, "0")) Then
+                ' Text holding a "*" or "#" does not reach here; e.Handled stays False, so the
+                ' 0 is typed.
                 If (CInt(tbxAcceptToIP1.Text) > 0) Then
                     ' Handle the "1 -> 10" case - Do not allow this key press!
                     If (tbxAcceptToIP1.SelectionLength < tbxAcceptToIP1.TextLength) Then
@@ -316,14 +316,13 @@ Partial Friend Class frmAccessList
             Dim selCnt As Integer = lvwAcceptList.SelectedItems.Count
             ' This is the only place that writes an address to several selected entries;
             ' TextChanged acts only with exactly one selected. KeyPress runs before the key
-            ' reaches the text, so sIP is built from the field values as they stood before this
-            ' key.
+            ' reaches the text, so sIP is built with this key applied to the first part.
             If (selCnt > 1) Then
                 Dim ip1, ip2, ip3, ip4 As String
                 Dim sIP As String
                 Dim idx, i As Integer
 
-                ip1 = tbxAcceptToIP1.Text.Trim()
+                ip1 = TextAfterKey(tbxAcceptToIP1, e.KeyChar).Trim()
                 ip2 = tbxAcceptToIP2.Text.Trim()
                 ip3 = tbxAcceptToIP3.Text.Trim()
                 ip4 = tbxAcceptToIP4.Text.Trim()
@@ -568,7 +567,7 @@ Partial Friend Class frmAccessList
             ' Don't allow 0 as leading digit if char by 0 will result in a 
             ' value > 255 even for the first character
             ' Eg. 320=3+"2"+"0"
-            If (tbxAcceptToIP2.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0")) Then
+            If (tbxAcceptToIP2.TextLength > 0 AndAlso IsNumeric(tbxAcceptToIP2.Text) AndAlso String.Equals(e.KeyChar, "0")) Then
                 If (CInt(tbxAcceptToIP2.Text) > 0) Then
                     ' Handle the "1 -> 10" case - Do not allow this key press!
                     If (tbxAcceptToIP2.SelectionLength < tbxAcceptToIP2.TextLength) Then
@@ -624,14 +623,14 @@ Partial Friend Class frmAccessList
             ' Check for Multiple Selected Items
             Dim selCnt As Integer = lvwAcceptList.SelectedItems.Count
             ' This is the only place that writes an address to several selected entries. sIP holds
-            ' the field values from before this key is applied.
+            ' the field values with this key applied.
             If (selCnt > 1) Then
                 Dim ip1, ip2, ip3, ip4 As String
                 Dim sIP As String
                 Dim idx, i As Integer
 
                 ip1 = tbxAcceptToIP1.Text.Trim()
-                ip2 = tbxAcceptToIP2.Text.Trim()
+                ip2 = TextAfterKey(tbxAcceptToIP2, e.KeyChar).Trim()
                 ip3 = tbxAcceptToIP3.Text.Trim()
                 ip4 = tbxAcceptToIP4.Text.Trim()
                 sIP = ip1 + "." + ip2 + "." + ip3 + "." + ip4
