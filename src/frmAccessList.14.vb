@@ -198,7 +198,7 @@ Partial Friend Class frmAccessList
             ' With a positive value, a zero at the caret start would become a leading zero, so it
             ' is refused unless the whole text is selected for replacement. If the value is
             ' already 0, another zero is refused and focus moves to octet 4.
-            If tbxAcceptToIP3.TextLength > 0 AndAlso String.Equals(CStr(e.KeyChar), "0") = True Then
+            If tbxAcceptToIP3.TextLength > 0 AndAlso IsNumeric(tbxAcceptToIP3.Text) = True AndAlso String.Equals(CStr(e.KeyChar), "0") = True Then
                 If CInt(tbxAcceptToIP3.Text) > 0 Then
                     If tbxAcceptToIP3.SelectionLength < tbxAcceptToIP3.TextLength Then
                         If tbxAcceptToIP3.SelectionStart = 0 Then
@@ -245,12 +245,12 @@ Partial Friend Class frmAccessList
 
             ' TextChanged handles only a single selection, so with several entries selected this
             ' writes the address to each of them. KeyPress fires before the typed character
-            ' reaches the box, so the address written is the text as it stood before this
-            ' keystroke.
+            ' reaches the box, so the address written is the text as this keystroke will
+            ' leave it.
             If accessCount > 1 Then
                 Dim toIP1 As String = tbxAcceptToIP1.Text.Trim
                 Dim toIP2 As String = tbxAcceptToIP2.Text.Trim
-                Dim toIP3 As String = tbxAcceptToIP3.Text.Trim
+                Dim toIP3 As String = TextAfterKey(tbxAcceptToIP3, e.KeyChar).Trim
                 Dim toIP4 As String = tbxAcceptToIP4.Text.Trim
 
                 Dim toIP As String = String.Intern(toIP1 & "." & toIP2 & "." & toIP3 & "." & toIP4)
@@ -429,7 +429,7 @@ Partial Friend Class frmAccessList
             End If
 
             ' As in octet 3, but a refused extra zero keeps focus in this box.
-            If tbxAcceptToIP4.TextLength > 0 AndAlso String.Equals(CStr(e.KeyChar), "0") = True Then
+            If tbxAcceptToIP4.TextLength > 0 AndAlso IsNumeric(tbxAcceptToIP4.Text) = True AndAlso String.Equals(CStr(e.KeyChar), "0") = True Then
                 If CInt(tbxAcceptToIP4.Text) > 0 Then
                     If tbxAcceptToIP4.SelectionLength < tbxAcceptToIP4.TextLength Then
                         If tbxAcceptToIP4.SelectionStart = 0 Then
@@ -461,7 +461,7 @@ Partial Friend Class frmAccessList
                 Dim toIP1 As String = tbxAcceptToIP1.Text.Trim
                 Dim toIP2 As String = tbxAcceptToIP2.Text.Trim
                 Dim toIP3 As String = tbxAcceptToIP3.Text.Trim
-                Dim toIP4 As String = tbxAcceptToIP4.Text.Trim
+                Dim toIP4 As String = TextAfterKey(tbxAcceptToIP4, e.KeyChar).Trim
 
                 Dim toIP As String = String.Intern(toIP1 & "." & toIP2 & "." & toIP3 & "." & toIP4)
                 If String.Equals(toIP, "...") = True Then toIP = String.Empty
@@ -537,15 +537,15 @@ Partial Friend Class frmAccessList
     ''' <summary>
     ''' This runs for any non-empty selection, including a single one, so one selected entry gets
     ''' its host written both here and in TextChanged. Because KeyPress comes before insertion, the
-    ''' value written here is the text before this key; for a single entry TextChanged then writes
-    ''' the updated text.
+    ''' value written here is the text as this key will leave it; for a single entry TextChanged
+    ''' then writes the updated text.
     ''' </summary>
     Private Sub tbxAcceptHost_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbxAcceptHost.KeyPress
         Try
             Dim accessCount As Integer = lvwAcceptList.SelectedItems.Count
 
             If accessCount > 0 Then
-                Dim acceptHost As String = String.Intern(tbxAcceptHost.Text.Trim)
+                Dim acceptHost As String = String.Intern(TextAfterKey(tbxAcceptHost, e.KeyChar).Trim)
                 Dim i As Integer
 
                 For i = 0 To (accessCount - 1)
