@@ -230,9 +230,9 @@ Partial Friend Class frmAccessList
                     Exit Sub
                 End If
             End If
-            ' When the field holds '*' or '#', CInt throws here. The empty Catch then ends the
-            ' handler with the zero accepted and the multi-selection update skipped.
-            If tbxRefuseFrIP1.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") Then
+            ' When the field holds '*' or '#', these zero rules are skipped and the zero is let
+            ' through.
+            If tbxRefuseFrIP1.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") AndAlso IsNumeric(tbxRefuseFrIP1.Text) Then
                 ' Test whether attempting to place leading zero
                 If CInt(tbxRefuseFrIP1.Text) > 0 Then
                     ' If text currently in control is greater than zero, evaluate if leading zero is permitted
@@ -275,7 +275,7 @@ Partial Friend Class frmAccessList
             End If
 
             ' KeyPress fires before the character reaches the text, so the address copied to every
-            ' selected entry is the text as it stood before this key. A single selection is
+            ' selected entry uses the text as it will stand after this key. A single selection is
             ' handled in TextChanged instead.
             Dim val As Integer      ' Index of the current selected item
             Dim i As Integer        ' Loop counter
@@ -283,7 +283,7 @@ Partial Friend Class frmAccessList
             If ct > 1 Then
                 ' Multiple items are selected: allow evaluation of IP address for multiple
                 ' entries and assign value of this field to each selected item
-                Dim frIP1 As String = tbxRefuseFrIP1.Text.Trim
+                Dim frIP1 As String = TextAfterKey(tbxRefuseFrIP1, e.KeyChar).Trim
                 Dim frIP2 As String = tbxRefuseFrIP2.Text.Trim
                 Dim frIP3 As String = tbxRefuseFrIP3.Text.Trim
                 Dim frIP4 As String = tbxRefuseFrIP4.Text.Trim
@@ -504,9 +504,8 @@ Partial Friend Class frmAccessList
                     Exit Sub
                 End If
             End If
-            ' As in field 1, CInt throws when the text holds '*' or '#'. The zero is then accepted
-            ' and the multi-selection update below is skipped.
-            If tbxRefuseFrIP2.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") Then
+            ' As in field 1, text holding '*' or '#' skips these zero rules.
+            If tbxRefuseFrIP2.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") AndAlso IsNumeric(tbxRefuseFrIP2.Text) Then
                 ' Test whether attempting to place leading zero
                 If CInt(tbxRefuseFrIP2.Text) > 0 Then
                     ' If text currently in control is greater than zero, evaluate if leading zero is permitted
@@ -559,7 +558,7 @@ Partial Friend Class frmAccessList
             End If
 
             ' As in field 1, this runs only for a multiple selection and copies the text as it
-            ' stood before this key.
+            ' will stand after this key.
             Dim val As Integer      ' Index of the current selected item
             Dim i As Integer        ' Loop counter
             Dim ct As Integer = lvwRefuseList.SelectedItems.Count
@@ -567,7 +566,7 @@ Partial Friend Class frmAccessList
                 ' Multiple items are selected: allow evaluation of IP address for multiple
                 ' entries and assign value of this field to each selected item
                 Dim frIP1 As String = tbxRefuseFrIP1.Text.Trim
-                Dim frIP2 As String = tbxRefuseFrIP2.Text.Trim
+                Dim frIP2 As String = TextAfterKey(tbxRefuseFrIP2, e.KeyChar).Trim
                 Dim frIP3 As String = tbxRefuseFrIP3.Text.Trim
                 Dim frIP4 As String = tbxRefuseFrIP4.Text.Trim
                 Dim frIP As String = String.Intern(frIP1 & "." & frIP2 & "." & frIP3 & "." & frIP4)
