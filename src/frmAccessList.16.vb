@@ -222,9 +222,9 @@ Partial Friend Class frmAccessList
 
             Dim intIter As Integer
 
-            ' CInt throws when the box holds "*" or "#". The empty Catch then lets the zero
+            ' When the box holds "*" or "#", these zero rules are skipped and the zero goes
             ' through as typed.
-            If tbxRefuseFrIP3.TextLength > 0 AndAlso (CStr(e.KeyChar) = "0") Then
+            If tbxRefuseFrIP3.TextLength > 0 AndAlso (CStr(e.KeyChar) = "0") AndAlso IsNumeric(tbxRefuseFrIP3.Text) Then
                 ' With a value above zero, a zero typed with the caret at the start would lead
                 ' the number, so it is refused. Typed over the whole text it makes the octet
                 ' "0", and focus moves on.
@@ -268,15 +268,15 @@ Partial Friend Class frmAccessList
                 End If
             End If
 
-            ' KeyPress runs before the character reaches the box, so the address written below
-            ' holds the text as it was before this keystroke.
+            ' KeyPress runs before the character reaches the box, so this keystroke is applied
+            ' to octet 3 below to form the address as it is after it.
             intSelCount = lvwRefuseList.SelectedItems.Count
             If intSelCount > 1 Then
                 ' There are two or more selected items.
 
                 strIPOctet1 = tbxRefuseFrIP1.Text.Trim
                 strIPOctet2 = tbxRefuseFrIP2.Text.Trim
-                strIPOctet3 = tbxRefuseFrIP3.Text.Trim
+                strIPOctet3 = TextAfterKey(tbxRefuseFrIP3, e.KeyChar).Trim
                 strIPOctet4 = tbxRefuseFrIP4.Text.Trim
                 strIPAddress = String.Intern(strIPOctet1 & "." & strIPOctet2 & "." & strIPOctet3 & "." & strIPOctet4)
                 If String.Equals(strIPAddress, "...") Then
@@ -493,7 +493,7 @@ Partial Friend Class frmAccessList
 
             Dim intIter As Integer
 
-            If tbxRefuseFrIP4.TextLength > 0 AndAlso (CStr(e.KeyChar) = "0") Then
+            If tbxRefuseFrIP4.TextLength > 0 AndAlso (CStr(e.KeyChar) = "0") AndAlso IsNumeric(tbxRefuseFrIP4.Text) Then
                 If CInt(tbxRefuseFrIP4.Text) > 0 Then
                     ' Non-leading zero.
                     If tbxRefuseFrIP4.SelectionLength < tbxRefuseFrIP4.TextLength Then
@@ -539,9 +539,8 @@ Partial Friend Class frmAccessList
                 strIPOctet1 = tbxRefuseFrIP1.Text.Trim
                 strIPOctet2 = tbxRefuseFrIP2.Text.Trim
                 strIPOctet3 = tbxRefuseFrIP3.Text.Trim
-                strIPOctet4 = tbxRefuseFrIP4.Text.Trim
-                ' As with octet 3, this address does not yet include the character of this key
-                ' press.
+                ' As with octet 3, this key press is applied to the octet here.
+                strIPOctet4 = TextAfterKey(tbxRefuseFrIP4, e.KeyChar).Trim
                 strIPAddress = String.Intern(strIPOctet1 & "." & strIPOctet2 & "." & strIPOctet3 & "." & strIPOctet4)
                 If String.Equals(strIPAddress, "...") Then
                     strIPAddress = String.Empty
