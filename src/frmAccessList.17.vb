@@ -204,7 +204,7 @@ Partial Friend Class frmAccessList
 
             Dim I As Integer
             ' Special handling for typing a zero into a box that already has text.
-            If tbxRefuseToIP1.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") Then
+            If tbxRefuseToIP1.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") AndAlso IsNumeric(tbxRefuseToIP1.Text) Then
                 'TEST for any other value being 0
                 If CInt(tbxRefuseToIP1.Text) > 0 Then
                     'there is something other then 0 in the first box.  Go to the next text box only if the cursor is at the far left of the text box.
@@ -262,8 +262,8 @@ Partial Friend Class frmAccessList
             'Save data for all selected items
             Dim iCount As Integer
             ' TextChanged exits when more than one row is selected, so the shared address is saved
-            ' here. KeyPress runs before the key changes the text, so the saved value does not yet
-            ' include this keystroke.
+            ' here. KeyPress runs before the key changes the text, so the first part is worked out
+            ' with this keystroke applied.
             iCount = lvwRefuseList.SelectedItems.Count
             If iCount > 1 Then
                 Dim listIndex As Integer
@@ -272,7 +272,7 @@ Partial Friend Class frmAccessList
 
 
                 'Get all the values
-                toIP1 = tbxRefuseToIP1.Text.Trim
+                toIP1 = TextAfterKey(tbxRefuseToIP1, e.KeyChar).Trim
                 toIP2 = tbxRefuseToIP2.Text.Trim
                 toIP3 = tbxRefuseToIP3.Text.Trim
                 toIP4 = tbxRefuseToIP4.Text.Trim
@@ -288,7 +288,7 @@ Partial Friend Class frmAccessList
                     ' Indices beyond refuseList are skipped.
                     If listIndex < accessPrefs.refuseList.Length Then
                         If String.Equals(accessPrefs.refuseList(listIndex).toIP, iDot) = False Then accessPrefs.refuseList(listIndex).toIP = iDot
-                        If String.Equals(lvwRefuseList.Items(listIndex).SubItems(0).Text, iDot) = False Then lvwRefuseList.Items(listIndex).SubItems(0).Text = iDot
+                        If String.Equals(lvwRefuseList.Items(listIndex).SubItems(1).Text, iDot) = False Then lvwRefuseList.Items(listIndex).SubItems(1).Text = iDot
                     End If
                 Next I
             End If
@@ -466,9 +466,9 @@ Partial Friend Class frmAccessList
             End If
 
             Dim I As Integer
-            ' If the text holds a wildcard, CInt throws. The empty Catch then leaves the keystroke
-            ' to be typed as normal.
-            If tbxRefuseToIP2.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") Then
+            ' If the text holds a wildcard, this check is skipped and the keystroke is typed as
+            ' normal.
+            If tbxRefuseToIP2.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") AndAlso IsNumeric(tbxRefuseToIP2.Text) Then
                 'TEST for any other value being 0
                 If CInt(tbxRefuseToIP2.Text) > 0 Then
                     'there is something other then 0 in this box.  Go to the next text box only if the cursor is at the far left of the text box.
@@ -517,7 +517,7 @@ Partial Friend Class frmAccessList
             '----------------------------------
             'Save data for all selected items
             Dim iCount As Integer
-            ' The text read here is from before this keystroke takes effect.
+            ' The second part is read with this keystroke applied.
             iCount = lvwRefuseList.SelectedItems.Count
             If iCount > 1 Then
                 Dim listIndex As Integer
@@ -527,7 +527,7 @@ Partial Friend Class frmAccessList
 
                 'Get all the values
                 toIP1 = tbxRefuseToIP1.Text.Trim
-                toIP2 = tbxRefuseToIP2.Text.Trim
+                toIP2 = TextAfterKey(tbxRefuseToIP2, e.KeyChar).Trim
                 toIP3 = tbxRefuseToIP3.Text.Trim
                 toIP4 = tbxRefuseToIP4.Text.Trim
 
@@ -540,7 +540,7 @@ Partial Friend Class frmAccessList
 
                     If listIndex < accessPrefs.refuseList.Length Then
                         If String.Equals(accessPrefs.refuseList(listIndex).toIP, iDot) = False Then accessPrefs.refuseList(listIndex).toIP = iDot
-                        If String.Equals(lvwRefuseList.Items(listIndex).SubItems(0).Text, iDot) = False Then lvwRefuseList.Items(listIndex).SubItems(0).Text = iDot
+                        If String.Equals(lvwRefuseList.Items(listIndex).SubItems(1).Text, iDot) = False Then lvwRefuseList.Items(listIndex).SubItems(1).Text = iDot
                     End If
                 Next I
             End If

@@ -89,6 +89,27 @@ Public Class ListFileTests
     End Sub
 
     <Fact>
+    Public Sub AKeyTypedWithSeveralEntriesSelectedReachesEachOfThem()
+        accessPrefs = New clsAccessPrefs()
+        accessPrefs.refuseList = {Entry("10.0.1.1", "10.0.1.1", "a", EntryMode.UseIPOnly), _
+                                  Entry("10.0.2.1", "10.0.2.1", "b", EntryMode.UseIPOnly)}
+        Using f As New frmAccessList()
+            f.Show()
+            f.lvwRefuseList.Items(0).Selected = True
+            f.lvwRefuseList.Items(1).Selected = True
+            f.tbxRefuseToIP1.Text = "10" : f.tbxRefuseToIP2.Text = "1" : f.tbxRefuseToIP3.Text = "3" : f.tbxRefuseToIP4.Text = "1"
+            f.tbxRefuseToIP2.SelectionStart = 1
+            GetType(frmAccessList).GetMethod("tbxRefuseToIP2_KeyPress", BindingFlags.NonPublic Or BindingFlags.Instance) _
+                .Invoke(f, New Object() {f.tbxRefuseToIP2, New KeyPressEventArgs("2"c)})
+            For i As Integer = 0 To 1
+                Assert.Equal("10.12.3.1", accessPrefs.refuseList(i).toIP)
+                Assert.Equal("10.12.3.1", f.lvwRefuseList.Items(i).SubItems(1).Text)
+            Next
+            Assert.Equal("10.0.1.1", f.lvwRefuseList.Items(0).SubItems(0).Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AccessListCheckOKAppliesEachEntryMode()
         Dim prefs As New Preferences()
         Assert.True(AccessListCheckOK(prefs, "any", "10.1.1.1"))
