@@ -200,9 +200,8 @@ Partial Friend Class frmAccessList
                     Exit Sub
                 End If
             End If
-            If tbxRefuseToIP3.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") Then
-                ' When the text holds "*" or "#", CInt throws here. The empty Catch then lets the
-                ' 0 through and skips the save below.
+            If tbxRefuseToIP3.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") AndAlso IsNumeric(tbxRefuseToIP3.Text) Then
+                ' When the text holds "*" or "#", this block is skipped and the 0 is let through.
                 If CInt(tbxRefuseToIP3.Text) > 0 Then
                     ' A 0 typed at the start of a positive value, with only part of the text
                     ' selected, would create a leading zero and is refused. If the whole text is
@@ -256,7 +255,7 @@ Partial Friend Class frmAccessList
             End If
             oct1 = tbxRefuseToIP1.Text.Trim
             oct2 = tbxRefuseToIP2.Text.Trim
-            oct3 = tbxRefuseToIP3.Text.Trim
+            oct3 = TextAfterKey(tbxRefuseToIP3, e.KeyChar).Trim
             oct4 = tbxRefuseToIP4.Text.Trim
             tmpIP = String.Intern(oct1 & "." & oct2 & "." & oct3 & "." & oct4)
             If String.Equals(tmpIP, "...") Then tmpIP = String.Empty
@@ -445,7 +444,7 @@ Partial Friend Class frmAccessList
                     Exit Sub
                 End If
             End If
-            If tbxRefuseToIP4.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") Then
+            If tbxRefuseToIP4.TextLength > 0 AndAlso String.Equals(e.KeyChar, "0") AndAlso IsNumeric(tbxRefuseToIP4.Text) Then
                 If CInt(tbxRefuseToIP4.Text) > 0 Then
                     If tbxRefuseToIP4.SelectionLength < tbxRefuseToIP4.TextLength Then
                         If tbxRefuseToIP4.SelectionStart = 0 Then
@@ -479,7 +478,7 @@ Partial Friend Class frmAccessList
             oct1 = tbxRefuseToIP1.Text.Trim
             oct2 = tbxRefuseToIP2.Text.Trim
             oct3 = tbxRefuseToIP3.Text.Trim
-            oct4 = tbxRefuseToIP4.Text.Trim
+            oct4 = TextAfterKey(tbxRefuseToIP4, e.KeyChar).Trim
             tmpIP = String.Intern(oct1 & "." & oct2 & "." & oct3 & "." & oct4)
             If String.Equals(tmpIP, "...") Then tmpIP = String.Empty
             For ctr = 0 To bCnt - 1
@@ -587,7 +586,7 @@ Partial Friend Class frmAccessList
             If toCount <= 0 Then
                 Exit Sub
             End If
-            Dim hName As String = String.Intern(tbxRefuseHost.Text.Trim)
+            Dim hName As String = String.Intern(TextAfterKey(tbxRefuseHost, e.KeyChar).Trim)
             For ctr = 0 To toCount - 1
                 toPos = lvwRefuseList.SelectedIndices(ctr)
                 If toPos < accessPrefs.refuseList.Length Then
