@@ -49,7 +49,7 @@ Partial Class frmAccessList
             appPassSaved = appPass
             passHintSaved = passHint
             If System.IO.File.Exists(sFileName) Then
-                Dim fileStream As New FileStream(sFileName, FileMode.Open)
+                Dim fileStream As New FileStream(sFileName, FileMode.Open, FileAccess.Read)
                 Dim streamReader As New StreamReader(fileStream)
                 ' A zero-length file leaves sFileText empty. That skips all parsing, leaves allOK
                 ' False, and the method returns False.
@@ -349,7 +349,7 @@ Partial Class frmAccessList
                                                                 End If
                                                             End If
                                                         End If
-                                                        currIndex = sKeyEnd + entryEnd.Length
+                                                        currIndex = entryEnd1 + entryEnd.Length
                                                     Else
                                                         endReached = True
                                                     End If
@@ -485,7 +485,7 @@ Partial Class frmAccessList
                                                                 End If
                                                             End If
                                                         End If
-                                                        currIndex = sKeyEnd + entryEnd.Length
+                                                        currIndex = entryEnd1 + entryEnd.Length
                                                     Else
                                                         endReached = True
                                                     End If
