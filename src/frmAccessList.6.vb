@@ -531,8 +531,13 @@ Partial Friend Class frmAccessList
                 accListLeft = 0
                 accListTop = 0
             End If
-            accListWidth = Me.Width
-            accListHeight = Me.Height
+            If Me.WindowState = FormWindowState.Minimized Then
+                accListWidth = Me.RestoreBounds.Width
+                accListHeight = Me.RestoreBounds.Height
+            Else
+                accListWidth = Me.Width
+                accListHeight = Me.Height
+            End If
 
             winAccList = Nothing
         Catch ex As Exception
