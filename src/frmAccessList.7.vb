@@ -210,13 +210,14 @@ Partial Friend Class frmAccessList
             Dim i As Integer
             Dim foundWideOpen As Boolean
             foundWideOpen = False
-            ' An accept entry counts as admitting everyone when both its from address and its
-            ' host name are empty after trimming. For example, a from address of "  " with an
+            ' An accept entry counts as admitting everyone when its from address is empty after
+            ' trimming or still holds the "..." placeholder, and its host name is empty after
+            ' trimming. For example, a from address of "  " with an
             ' empty host name matches. Only the first such entry is needed to raise the
             ' warning.
             If accessPrefs.acceptList IsNot Nothing Then
                 For i = 0 To accessPrefs.acceptList.Length - 1
-                    If String.Equals(accessPrefs.acceptList(i).frIP.Trim, "") Then
+                    If String.Equals(accessPrefs.acceptList(i).frIP.Trim, "") OrElse String.Equals(accessPrefs.acceptList(i).frIP, "...") Then
                         If String.Equals(accessPrefs.acceptList(i).hostName.Trim, "") Then
                             foundWideOpen = True
                             Exit For
