@@ -756,19 +756,24 @@ Friend Class frmConnectionList
             ' Retain information
             conList = Nothing
 
-            ' The position is kept only in the Normal state. Minimized or maximized forms store 0
-            ' and 0, which Load does not treat as a request to centre. The size is always stored,
-            ' including a maximized size.
+            ' The position is kept only in the Normal state. Minimized or maximized forms store -1
+            ' and -1, which Load treats as a request to centre. The size is always stored,
+            ' including a maximized size; a minimized form stores the size it returns to.
             If (Me.WindowState = FormWindowState.Normal) Then
                 conListLeft = Me.Left
                 conListTop = Me.Top
             Else
                 ' Reset Left and Top so that the form is centered on open
-                conListLeft = 0
-                conListTop = 0
+                conListLeft = -1
+                conListTop = -1
             End If
-            conListWidth = Me.Width
-            conListHeight = Me.Height
+            If Me.WindowState = FormWindowState.Minimized Then
+                conListWidth = Me.RestoreBounds.Width
+                conListHeight = Me.RestoreBounds.Height
+            Else
+                conListWidth = Me.Width
+                conListHeight = Me.Height
+            End If
             ' This clears the shared reference to this window once its settings are saved; the
             ' Catch below clears it too.
             winConList = Nothing
