@@ -1750,8 +1750,8 @@ Inherits Form
         ' Static, so the value persists between clicks on this form instance. It is passed to
         ' GetLocalIP on every lookup.
         Static localEntry As Integer = 0
+        Dim ok As Boolean = btnOK.Enabled
         Try
-            Dim ok As Boolean
             Dim myHostInstances As Integer
             ' Blocks a second click while a lookup runs. gettingIP also keeps the octet
             ' TextChanged handlers quiet while the boxes are written.
@@ -1832,6 +1832,7 @@ Inherits Form
                 btnOK.Focus()
             Else
                 btnOK.Enabled = ok
+                btnGetIP.Enabled = True
             End If
             ' Cleared on both paths before Finally runs. Finally then undoes what
             ' btnGetIP_MouseDown set.
@@ -1843,6 +1844,8 @@ Inherits Form
                                                "aeaTvH[x;P>>S<LPmBK_e`sfyUE[]", String.Empty, String.Empty, errDec)
                 MessageBox.Show(errMsg & exc.Message)
             End If
+            btnOK.Enabled = ok
+            btnGetIP.Enabled = True
             gettingIP = False
         Finally
             ' Timer off, LED back to idle frame 0, status text cleared and colour back to red for
