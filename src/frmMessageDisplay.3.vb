@@ -158,18 +158,26 @@ Partial Friend Class frmMessageDisplay
                 Next i
             End If
             If reorder Then
-                ' Columns are added slot by slot, so the collection order follows the saved
-                ' indexes.
+                ' Columns are added in the fixed sub-item order, and each is then moved to its
+                ' saved slot.
+                With lvwSenderList.Columns
+                    ' These header texts must match the Case labels in the Closing handler,
+                    ' which finds each column by its text.
+                    .Add("Sender Name", msgDispUsrNameWidth, HorizontalAlignment.Left)
+                    .Add("Sender Host", msgDispUsrHostWidth, HorizontalAlignment.Left)
+                    .Add("Sender IP", msgDispUsrIPWidth, HorizontalAlignment.Left)
+                    .Add("Server Name", msgDispSvrNameWidth, HorizontalAlignment.Left)
+                    .Add("Server Host", msgDispSvrHostWidth, HorizontalAlignment.Left)
+                    .Add("Server IP", msgDispSvrIPWidth, HorizontalAlignment.Left)
+                End With
                 For i As Int32 = 0 To 5
                     With lvwSenderList.Columns
-                        ' These header texts must match the Case labels in the Closing handler,
-                        ' which finds each column by its text.
-                        If msgDispUsrNameIndex = i Then .Add("Sender Name", msgDispUsrNameWidth, HorizontalAlignment.Left)
-                        If msgDispUsrHostIndex = i Then .Add("Sender Host", msgDispUsrHostWidth, HorizontalAlignment.Left)
-                        If msgDispUsrIPIndex = i Then .Add("Sender IP", msgDispUsrIPWidth, HorizontalAlignment.Left)
-                        If msgDispSvrNameIndex = i Then .Add("Server Name", msgDispSvrNameWidth, HorizontalAlignment.Left)
-                        If msgDispSvrHostIndex = i Then .Add("Server Host", msgDispSvrHostWidth, HorizontalAlignment.Left)
-                        If msgDispSvrIPIndex = i Then .Add("Server IP", msgDispSvrIPWidth, HorizontalAlignment.Left)
+                        If msgDispUsrNameIndex = i Then .Item(0).DisplayIndex = i
+                        If msgDispUsrHostIndex = i Then .Item(1).DisplayIndex = i
+                        If msgDispUsrIPIndex = i Then .Item(2).DisplayIndex = i
+                        If msgDispSvrNameIndex = i Then .Item(3).DisplayIndex = i
+                        If msgDispSvrHostIndex = i Then .Item(4).DisplayIndex = i
+                        If msgDispSvrIPIndex = i Then .Item(5).DisplayIndex = i
                     End With
                 Next i
             Else
@@ -291,8 +299,13 @@ Partial Friend Class frmMessageDisplay
                     msgDispTop = 0
                 End If
             End If
-            msgDispWidth = Me.Width
-            msgDispHeight = Me.Height
+            If Me.WindowState = FormWindowState.Minimized Then
+                msgDispWidth = Me.RestoreBounds.Width
+                msgDispHeight = Me.RestoreBounds.Height
+            Else
+                msgDispWidth = Me.Width
+                msgDispHeight = Me.Height
+            End If
             msgDispPanListWidth = panListSelection.Width
             msgDispPanListHeight = panListSelection.Height
             msgDispPanSelWidth = panSelection.Width
@@ -308,7 +321,7 @@ Partial Friend Class frmMessageDisplay
             For i = 0 To 5
                 Select Case lvwSenderList.Columns(i).Text
                     Case "Sender Name"
-                        msgDispUsrNameIndex = i
+                        msgDispUsrNameIndex = lvwSenderList.Columns(i).DisplayIndex
                         If lvwSenderList.Columns(i).Width > minSize Then
                             msgDispUsrNameWidth = lvwSenderList.Columns(i).Width
                         Else
@@ -316,7 +329,7 @@ Partial Friend Class frmMessageDisplay
                         End If
                         Exit Select
                     Case "Sender Host"
-                        msgDispUsrHostIndex = i
+                        msgDispUsrHostIndex = lvwSenderList.Columns(i).DisplayIndex
                         If lvwSenderList.Columns(i).Width > minSize Then
                             msgDispUsrHostWidth = lvwSenderList.Columns(i).Width
                         Else
@@ -324,7 +337,7 @@ Partial Friend Class frmMessageDisplay
                         End If
                         Exit Select
                     Case "Sender IP"
-                        msgDispUsrIPIndex = i
+                        msgDispUsrIPIndex = lvwSenderList.Columns(i).DisplayIndex
                         If lvwSenderList.Columns(i).Width > minSize Then
                             msgDispUsrIPWidth = lvwSenderList.Columns(i).Width
                         Else
@@ -332,7 +345,7 @@ Partial Friend Class frmMessageDisplay
                         End If
                         Exit Select
                     Case "Server Name"
-                        msgDispSvrNameIndex = i
+                        msgDispSvrNameIndex = lvwSenderList.Columns(i).DisplayIndex
                         If lvwSenderList.Columns(i).Width > minSize Then
                             msgDispSvrNameWidth = lvwSenderList.Columns(i).Width
                         Else
@@ -340,7 +353,7 @@ Partial Friend Class frmMessageDisplay
                         End If
                         Exit Select
                     Case "Server Host"
-                        msgDispSvrHostIndex = i
+                        msgDispSvrHostIndex = lvwSenderList.Columns(i).DisplayIndex
                         If lvwSenderList.Columns(i).Width > minSize Then
                             msgDispSvrHostWidth = lvwSenderList.Columns(i).Width
                         Else
@@ -348,7 +361,7 @@ Partial Friend Class frmMessageDisplay
                         End If
                         Exit Select
                     Case "Server IP"
-                        msgDispSvrIPIndex = i
+                        msgDispSvrIPIndex = lvwSenderList.Columns(i).DisplayIndex
                         If lvwSenderList.Columns(i).Width > minSize Then
                             msgDispSvrIPWidth = lvwSenderList.Columns(i).Width
                         Else
