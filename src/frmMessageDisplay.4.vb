@@ -67,9 +67,7 @@ Partial Friend Class frmMessageDisplay
 
             For trailCtr = trailPosition To 0 Step -1
 
-                Dim aChar As Integer = Asc(rtbReply.Text.Substring(trailCtr, 1))
-
-                If (aChar >= 33) AndAlso (aChar <= 126) Then ' we found the last visible character
+                If Not Char.IsWhiteSpace(rtbReply.Text, trailCtr) AndAlso Not Char.IsControl(rtbReply.Text, trailCtr) Then ' we found the last visible character
 
                     If msgEncrypt Then
 
@@ -217,8 +215,10 @@ Partial Friend Class frmMessageDisplay
 
                 ' sent is reset for each sender, so a route found for one sender does not stop the
                 ' search for the next.
+                Dim anySent As Boolean = False
                 For i = 0 To senders.Length - 1
 
+                    anySent = anySent OrElse sent
                     sent = False
 
                     Dim name, hostName, IP, linkHost, linkIP, cltName, cltIP, sName, sHostName, sIP, srvHostName, srvIP As String
@@ -317,9 +317,10 @@ Partial Friend Class frmMessageDisplay
 
                                         End With
                                     Catch ex As Exception
+                                        Continue For
                                     End Try
 
-                                    sent = True
+                                    sent = Not (clientConnection(j).socketStream Is Nothing)
 
                                     Exit For
 
@@ -398,6 +399,7 @@ Partial Friend Class frmMessageDisplay
 
                                             End With
                                         Catch ex As Exception
+                                            Continue For
                                         End Try
 
                                         sent = True
@@ -481,6 +483,7 @@ Partial Friend Class frmMessageDisplay
 
                                             End With
                                         Catch ex As Exception
+                                            Continue For
                                         End Try
 
                                         sent = True
@@ -568,6 +571,7 @@ Partial Friend Class frmMessageDisplay
 
                                         End With
                                     Catch ex As Exception
+                                        Continue For
                                     End Try
 
                                     sent = True
@@ -646,6 +650,7 @@ Partial Friend Class frmMessageDisplay
 
                                             End With
                                         Catch ex As Exception
+                                            Continue For
                                         End Try
 
                                         sent = True
@@ -727,6 +732,7 @@ Partial Friend Class frmMessageDisplay
 
                                             End With
                                         Catch ex As Exception
+                                            Continue For
                                         End Try
 
                                         sent = True
@@ -744,6 +750,8 @@ Partial Friend Class frmMessageDisplay
                     End If
 
                 Next i
+
+                sent = sent OrElse anySent
 
             Else ' simply send a send request to the server, if this is a client
 
@@ -783,6 +791,7 @@ Partial Friend Class frmMessageDisplay
 
                                 End With
                             Catch ex As Exception
+                                Continue For
                             End Try
 
                             sent = True
