@@ -598,7 +598,7 @@ Partial Friend Class frmMessageDisplay
                             ' list shows no dialog.
                             If strMsg.Length > 0 Then
                                 ' Save As
-                                Dim saveFDlog As New SaveFileDialog()
+                                Using saveFDlog As New SaveFileDialog()
                                 With saveFDlog
                                     ' The dialog asks before overwriting an existing file and adds
                                     ' ".txt" when the name has no extension.
@@ -624,6 +624,7 @@ Partial Friend Class frmMessageDisplay
                                         MsgWin(strMsg.ToString(), strPassword, 0, 4)
                                     End If
                                 End If
+                                End Using
                                 strMsg = Nothing
                             End If
                         Case Else
@@ -652,7 +653,7 @@ Partial Friend Class frmMessageDisplay
                             End If
                             If strMsg.Length > 0 Then
                                 ' Save As
-                                Dim saveFDlog As New SaveFileDialog()
+                                Using saveFDlog As New SaveFileDialog()
                                 With saveFDlog
                                     .OverwritePrompt = True
                                     .AddExtension = True
@@ -674,6 +675,7 @@ Partial Friend Class frmMessageDisplay
                                         MsgWin(strMsg.ToString(), strPassword, 0, 4)
                                     End If
                                 End If
+                                End Using
                                 strMsg = Nothing
                             End If
                         Case 94 ' select all
