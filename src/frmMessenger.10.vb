@@ -10,9 +10,11 @@ Partial Friend Class frmMessenger
         Static busy As Boolean = False
 
         Dim bRtn2 As Boolean
+        Dim sentAny As Boolean
         Dim rcvList() As ID
         Dim retStr, errRetStr As String
-        Dim i, c, k, j, waitCount As Integer
+        Dim i, c, k, j As Integer
+        Dim waitCount As Long
         Dim item As System.Windows.Forms.ListViewItem
         Dim rnd As Random
         Dim rcvBackupList() As ID
@@ -64,12 +66,12 @@ Partial Friend Class frmMessenger
             msgInputUndoList.entry(msgInputUndoList.currentIndex).selLock = True
 
             msgText = ""
-            ' Scans backward for the last character with code 33 to 126 and keeps everything up to
-            ' it. Trailing spaces, line breaks and characters outside that range are cut off. If
+            ' Scans backward for the last character with code 33 to 126 or above 160 and keeps
+            ' everything up to it. Trailing spaces, line breaks and control characters are cut off. If
             ' no character qualifies, msgText stays "".
             For i = rtbMsgInput.TextLength - 1 To 0 Step -1
-                Select Case Asc(rtbMsgInput.Text.Substring(i, 1))
-                    Case 33 To 126
+                Select Case AscW(rtbMsgInput.Text.Substring(i, 1))
+                    Case 33 To 126, Is > 160
                         ' When encrypting, the hash of the fixed tag is put in front of the
                         ' encrypted text, so the hash sits at the start of the content. Only the
                         ' trimmed text is encrypted, with homeSite passed to Encrypt.
@@ -165,9 +167,9 @@ Partial Friend Class frmMessenger
                 End With
 
                 For i = 0 To rcvList.Length - 1
-                    ' bRtn2 is reset for every recipient, so after the loop it holds the result
-                    ' for the last recipient only. That value decides whether the message is shown
-                    ' below.
+                    ' bRtn2 is reset for every recipient. sentAny keeps whether any recipient got
+                    ' a route, and that decides whether the message is shown below.
+                    If (bRtn2 = True) Then sentAny = True
                     bRtn2 = False
                     With rcvList(i)
                         rcvName = .name
@@ -228,15 +230,16 @@ Partial Friend Class frmMessenger
                                                     .msgSendRequest.receiverList = rcvBackupList
                                                     .msgSendRequest.content = msgText
                                                 End With
-                                                ' Write errors are caught and ignored. bRtn2 below
-                                                ' records that a route was chosen, not that the
-                                                ' write succeeded. It is set even when socketStream
-                                                ' is Nothing and nothing is written.
+                                                ' A write error moves on to the next route. bRtn2
+                                                ' below records that a route was chosen. It is set
+                                                ' even when socketStream is Nothing and nothing is
+                                                ' written.
                                                 .netWriter.Write(.sendMsg.GetMsgStr)
                                                 .netWriter.Flush()
                                             End If
                                         End With
                                     Catch exc1
+                                        Continue For
                                     End Try
                                     bRtn2 = True
                                     Exit For
@@ -284,6 +287,7 @@ Partial Friend Class frmMessenger
                                                 End If
                                             End With
                                         Catch exc2
+                                            Continue For
                                         End Try
                                         bRtn2 = True
                                         Exit For
@@ -335,6 +339,7 @@ Partial Friend Class frmMessenger
                                                 End If
                                             End With
                                         Catch exc3
+                                            Continue For
                                         End Try
                                         bRtn2 = True
                                         Exit For
@@ -385,6 +390,7 @@ Partial Friend Class frmMessenger
                                             End If
                                         End With
                                     Catch exc4
+                                        Continue For
                                     End Try
                                     bRtn2 = True
                                     Exit For
@@ -430,6 +436,7 @@ Partial Friend Class frmMessenger
                                                 End If
                                             End With
                                         Catch exc5
+                                            Continue For
                                         End Try
                                         bRtn2 = True
                                         Exit For
@@ -480,6 +487,7 @@ Partial Friend Class frmMessenger
                                                 End If
                                             End With
                                         Catch exc6
+                                            Continue For
                                         End Try
                                         bRtn2 = True
                                         Exit For
@@ -489,6 +497,7 @@ Partial Friend Class frmMessenger
                         End If
                     End If
                 Next
+                If (sentAny = True) Then bRtn2 = True
             Else
                 ' Outside server mode, the whole recipient list goes in one request through the
                 ' first live server connection. msgID is not filled in here.
@@ -511,9 +520,10 @@ Partial Friend Class frmMessenger
                                     End If
                                 End With
                             Catch exc7
+                                Continue For
                             End Try
                             ' The first connection that passes the checks counts as sent, even if
-                            ' its stream is Nothing or the write fails.
+                            ' its stream is Nothing.
                             bRtn2 = True
                             Exit For
                         End If
