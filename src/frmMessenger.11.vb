@@ -37,13 +37,19 @@ Partial Friend Class frmMessenger
 
         Finally
 
-            If OkToConnect() = True AndAlso btnConnect.Enabled = False Then
-                btnConnect.Enabled = True
-            End If
+            ' The form may be gone by now, when the program is closing.
+            Try
+                Me.BeginInvoke(New MethodInvoker(Sub()
+                                                     If OkToConnect() = True AndAlso btnConnect.Enabled = False Then
+                                                         btnConnect.Enabled = True
+                                                     End If
 
-            If ddlSelectServer.Enabled = False Then
-                ddlSelectServer.Enabled = True
-            End If
+                                                     If ddlSelectServer.Enabled = False Then
+                                                         ddlSelectServer.Enabled = True
+                                                     End If
+                                                 End Sub))
+            Catch
+            End Try
         End Try
     End Sub
 
@@ -288,14 +294,15 @@ Partial Friend Class frmMessenger
             Dim asciiCode As Integer
 
             ' The scan runs backwards from the last character to the last one in 33..126
-            ' (printable ASCII without space), and only text up to that character is sent. For "hi
-            ' \r\n" (length 5) the scan stops at index 1 and "hi" is sent. Trailing spaces, line
-            ' breaks and any other trailing characters outside that range are dropped.
+            ' (printable ASCII without space) or above 159 and not white space, and only text up to
+            ' that character is sent. For "hi \r\n" (length 5) the scan stops at index 1 and "hi" is
+            ' sent. Trailing spaces, line breaks and any other trailing characters outside that
+            ' range are dropped.
             For rtbMsgScannerIndex = rtbMsgLength To 0 Step -1
 
-                asciiCode = Asc(rtbMsgInput.Text.Substring(rtbMsgScannerIndex, 1))
+                asciiCode = AscW(rtbMsgInput.Text.Substring(rtbMsgScannerIndex, 1))
 
-                If asciiCode >= 33 AndAlso asciiCode <= 126 Then
+                If (asciiCode >= 33 AndAlso asciiCode <= 126) OrElse (asciiCode > 159 AndAlso Not Char.IsWhiteSpace(ChrW(asciiCode))) Then
 
                     If msgEncrypt = True Then
                         ' Only the trimmed text is encrypted. The hashed marker is put in front of
@@ -393,6 +400,7 @@ Partial Friend Class frmMessenger
             If serverMode = True Then
 
                 Dim localServerName, localServerHostName, localServerIP As String
+                Dim msgSentAny As Boolean = False
 
                 With localServer
                     localServerName = .name
@@ -481,16 +489,16 @@ Partial Friend Class frmMessenger
 
                                                 .netWriter.Write(.sendMsg.GetMsgStr)
                                                 .netWriter.Flush()
+                                                msgSent = True
                                             End If
                                         End With
 
                                     Catch errExc As Exception
                                     End Try
 
-                                    ' A connection counts as sent once it has matched, whether or
-                                    ' not the write succeeded. Write errors are swallowed so the
-                                    ' remaining recipients are still tried.
-                                    msgSent = True
+                                    ' A connection counts as sent only once the write has
+                                    ' completed. Write errors are swallowed so the remaining
+                                    ' recipients are still tried.
 
                                     Exit For
                                 End If
@@ -550,6 +558,7 @@ Partial Friend Class frmMessenger
                                             End With
 
                                         Catch errExc As Exception
+                                            Continue For
                                         End Try
 
                                         msgSent = True
@@ -614,6 +623,7 @@ Partial Friend Class frmMessenger
                                             End With
 
                                         Catch errExc As Exception
+                                            Continue For
                                         End Try
 
                                         msgSent = True
@@ -678,6 +688,7 @@ Partial Friend Class frmMessenger
                                         End With
 
                                     Catch errExc As Exception
+                                        Continue For
                                     End Try
 
                                     msgSent = True
@@ -737,6 +748,7 @@ Partial Friend Class frmMessenger
                                             End With
 
                                         Catch errExc As Exception
+                                            Continue For
                                         End Try
 
                                         msgSent = True
@@ -798,6 +810,7 @@ Partial Friend Class frmMessenger
                                             End With
 
                                         Catch errExc As Exception
+                                            Continue For
                                         End Try
 
                                         msgSent = True
@@ -808,7 +821,11 @@ Partial Friend Class frmMessenger
                             Next
                         End If
                     End If
+
+                    If msgSent = True Then msgSentAny = True
                 Next
+
+                msgSent = msgSentAny
             Else
 
                 ' In client mode all recipients go in one request on the first live server
@@ -838,6 +855,7 @@ Partial Friend Class frmMessenger
                                 End With
 
                             Catch errExc As Exception
+                                Continue For
                             End Try
 
                             msgSent = True
@@ -848,9 +866,9 @@ Partial Friend Class frmMessenger
                 End If
             End If
 
-            ' In server mode msgSent holds the result for the last recipient only. Whether the
-            ' message is displayed and the input cleared therefore depends on that recipient
-            ' having matched a route.
+            ' In server mode msgSent is True when any recipient matched a route. Whether the
+            ' message is displayed and the input cleared therefore depends on at least one
+            ' recipient having matched a route.
             If msgSent = True Then
 
                 'SEND MSG TO DISPLAY WINDOW
