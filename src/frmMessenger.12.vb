@@ -156,7 +156,9 @@ Partial Friend Class frmMessenger
                                     .BeginUpdate()
                                     ' A clone is added because a ListViewItem can belong to only
                                     ' one ListView at a time.
-                                    .Items.Add(lviClient.Clone)
+                                    Dim lviNew As ListViewItem = CType(lviClient.Clone, ListViewItem)
+                                    If nameColumn > 0 Then lviNew.SubItems.RemoveAt(0)
+                                    .Items.Add(lviNew)
                                     .EndUpdate()
                                 End With
 
@@ -645,8 +647,8 @@ Partial Friend Class frmMessenger
 
             End If
 
-            ' Clears only the local reference to the dialog.
-            If Not (frmNew Is Nothing) Then frmNew = Nothing
+            ' Disposes the dialog and clears the local reference to it.
+            If Not (frmNew Is Nothing) Then frmNew.Dispose() : frmNew = Nothing
 
             btnServerListSetup.Enabled = True
 
@@ -656,7 +658,7 @@ Partial Friend Class frmMessenger
                 MessageBox.Show(Decrypt("s<SweB@dM_Kd]eSEgGn`iIU@RkPQPqD[;cOIGiFREkFpY[L\uu_a^FGLik=PmHZYFHVPBe;PHK_y;QzU]JQ[]", String.Empty, String.Empty, Nothing) & ex.Message)
             End If
 
-            If Not (frmNew Is Nothing) Then frmNew = Nothing
+            If Not (frmNew Is Nothing) Then frmNew.Dispose() : frmNew = Nothing
             btnServerListSetup.Enabled = True
 
         End Try
