@@ -117,7 +117,9 @@ Partial Friend Class frmMessenger
                                     .BeginUpdate()
                                     ' A ListViewItem can belong to only one ListView, so a clone
                                     ' is added and the row stays in the Online List.
-                                    .Items.Add(lvItem.Clone)
+                                    tmpLvItem = CType(lvItem.Clone, ListViewItem)
+                                    If msgColPos = 1 Then tmpLvItem.SubItems.RemoveAt(0)
+                                    .Items.Add(tmpLvItem)
                                     .EndUpdate()
                                 End With
 
