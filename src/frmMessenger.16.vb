@@ -71,8 +71,8 @@ Private Sub PopupMenu(ByVal iPopupID As Integer)
                         If (rtbMsgInput.SelectionLength > 0) Then
 
                             ' This branch runs only when the trimmed input is non-empty. For blank
-                            ' or whitespace-only input, Cut, Copy and Delete keep the Enabled
-                            ' state an earlier popup gave them.
+                            ' or whitespace-only input, Cut, Copy and Delete are disabled in the
+                            ' Else branch below.
                             If Not (mniEditCut.Enabled = True) Then mniEditCut.Enabled = True
 
                         Else
@@ -85,6 +85,12 @@ Private Sub PopupMenu(ByVal iPopupID As Integer)
                         'of selection length.
                         If Not (mniEditCopy.Enabled = True) Then mniEditCopy.Enabled = True
                         If Not (mniEditDelete.Enabled = True) Then mniEditDelete.Enabled = True
+
+                    Else
+
+                        If (mniEditCut.Enabled = True) Then mniEditCut.Enabled = False
+                        If (mniEditCopy.Enabled = True) Then mniEditCopy.Enabled = False
+                        If (mniEditDelete.Enabled = True) Then mniEditDelete.Enabled = False
 
                     End If
 
@@ -130,6 +136,7 @@ Private Sub PopupMenu(ByVal iPopupID As Integer)
                         ' row.
                         If Not (mniMainSeparator1.Visible = True) Then mniMainSeparator1.Visible = True
                         If Not (mniMainCopy.Visible = True) Then mniMainCopy.Visible = True
+                        If Not (mniMainCopy.Enabled = True) Then mniMainCopy.Enabled = True
                         If Not (mniMainClear.Visible = True) Then mniMainClear.Visible = True
                         If Not (mniMainSeparator2.Visible = True) Then mniMainSeparator2.Visible = True
                         If Not (mniMainSaveAs.Visible = True) Then mniMainSaveAs.Visible = True
@@ -169,6 +176,7 @@ Private Sub PopupMenu(ByVal iPopupID As Integer)
                         If Not (mniMainSelectAll.Visible = True) Then mniMainSelectAll.Visible = True
                         If Not (mniMainSeparator1.Visible = True) Then mniMainSeparator1.Visible = True
                         If Not (mniMainCopy.Visible = True) Then mniMainCopy.Visible = True
+                        If Not (mniMainCopy.Enabled = True) Then mniMainCopy.Enabled = True
                         If Not (mniMainClear.Visible = True) Then mniMainClear.Visible = True
                         If Not (mniMainSeparator2.Visible = True) Then mniMainSeparator2.Visible = True
                         If Not (mniMainSaveAs.Visible = True) Then mniMainSaveAs.Visible = True
@@ -192,8 +200,8 @@ Private Sub PopupMenu(ByVal iPopupID As Integer)
                     If Not (mniMainSetStatLimit.Visible = True) Then mniMainSetStatLimit.Visible = True
 
 
-                ' Cases 1200 and 1300 never set mniMainCopy.Enabled. The value set here, or in
-                ' case 1700, carries over to the next popup over the message or status view.
+                ' Cases 1200 and 1300 enable mniMainCopy when their view holds content, so the
+                ' value set here, or in case 1700, does not carry over to them.
                 Case 1400 'Server disp text box
 
                     'Enable or disable 'Copy' as the rules dictate.  
@@ -380,8 +388,8 @@ Private Sub PopupMenu(ByVal iPopupID As Integer)
 
                     Else
 
-                        ' A blank or whitespace-only host label disables Copy. That Enabled state
-                        ' persists into later popups of the other mniMain areas.
+                        ' A blank or whitespace-only host label disables Copy. The other mniMain
+                        ' areas set their own Enabled state for Copy.
                         If (mniMainCopy.Enabled = True) Then mniMainCopy.Enabled = False
 
                     End If
