@@ -313,6 +313,7 @@ Partial Friend Class frmMessenger
                                 End If
                                 'dispose
                                 If (Not setDispLimitForm Is Nothing) Then
+                                    setDispLimitForm.Dispose()
                                     setDispLimitForm = Nothing
                                 End If
                             End With
@@ -493,6 +494,7 @@ Partial Friend Class frmMessenger
                                 End If
                                 'dispose
                                 If (Not setDispLimitForm Is Nothing) Then
+                                    setDispLimitForm.Dispose()
                                     setDispLimitForm = Nothing
                                 End If
                             End With
