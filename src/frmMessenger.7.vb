@@ -52,10 +52,15 @@ Partial Friend Class frmMessenger
                         svrTop = 0
                     End If
                 End If
-                ' Width and Height are saved in every window state, so a maximized window stores
-                ' its maximized size.
-                svrWidth = Me.Width
-                svrHeight = Me.Height
+                ' Width and Height are saved as the restore size, so a maximized or minimized
+                ' window stores the size it returns to.
+                If Me.WindowState = FormWindowState.Normal Then
+                    svrWidth = Me.Width
+                    svrHeight = Me.Height
+                Else
+                    svrWidth = Me.RestoreBounds.Width
+                    svrHeight = Me.RestoreBounds.Height
+                End If
 
                 svrPanMainWidth = panMain.Width
                 svrPanMainHeight = panMain.Height
@@ -302,8 +307,13 @@ Partial Friend Class frmMessenger
                     End If
                 End If
                 With Me
-                    cliWidth = .Width
-                    cliHeight = .Height
+                    If .WindowState = FormWindowState.Normal Then
+                        cliWidth = .Width
+                        cliHeight = .Height
+                    Else
+                        cliWidth = .RestoreBounds.Width
+                        cliHeight = .RestoreBounds.Height
+                    End If
 
                     cliPanMainWidth = .panMain.Width
                     cliPanMainHeight = .panMain.Height
@@ -610,10 +620,19 @@ Partial Friend Class frmMessenger
                 ' Each StreamWriter is closed before its FileStream, so any text still buffered in
                 ' the writer reaches the file first. An exception here sends control to the inner
                 ' Catch, and the trial notice and GC.Collect are then skipped.
-                swMsgLog.Close()
-                fsMsgLog.Close()
-                swStatLog.Close()
-                fsStatLog.Close()
+                Try
+                    If Not (swMsgLog Is Nothing) Then swMsgLog.Close()
+                Finally
+                    Try
+                        If Not (fsMsgLog Is Nothing) Then fsMsgLog.Close()
+                    Finally
+                        Try
+                            If Not (swStatLog Is Nothing) Then swStatLog.Close()
+                        Finally
+                            If Not (fsStatLog Is Nothing) Then fsStatLog.Close()
+                        End Try
+                    End Try
+                End Try
 
                 ' The notice appears only when the count is strictly greater than maxSeconds. A
                 ' count equal to maxSeconds shows nothing. It is shown after the logs are closed,

@@ -54,6 +54,7 @@ Public Class ClientTests
         localAddress = IPAddress.Loopback
         chatPort = 0
         maxRequestLimit = Integer.MaxValue
+        maxSeconds = 3600   ' as Main sets it, so the trial clock leaves the window open
         winClient = New frmMessenger()
         Dim handle As IntPtr = winClient.Handle
         Dim listener As New TcpListener(IPAddress.Loopback, 0)

@@ -26,6 +26,7 @@ Public Class ServerTests
     Private Shared Function LoginResult(pwd As String, Optional clientHost As String = "pc1") As InstantMessage
         serverMode = True
         appExit = False
+        maxSeconds = 3600   ' as Main sets it, so the trial clock leaves the window open
         winServer = New frmMessenger()
         Dim handle As IntPtr = winServer.Handle
         localServer = New ServerID("srv", String.Empty, "pw", "srvhost", IPAddress.Loopback, 0)
@@ -153,6 +154,7 @@ Public Class ServerTests
         onlineList = Nothing
         clientConnection = Nothing
         maxAcceptLimit = 1
+        maxSeconds = 3600   ' as Main sets it, so the trial clock leaves the window open
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
         Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port

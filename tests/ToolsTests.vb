@@ -90,6 +90,7 @@ Public Class ToolsTests
         Next
         gbRegValid = False
         onlineList = Nothing
+        maxSeconds = 3600
     End Sub
 
     <Fact>
