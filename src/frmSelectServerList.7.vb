@@ -308,6 +308,9 @@ Partial Friend Class frmSelectServerList
                         iList += 1
                     End If
                 Next
+                If iList = 0 Then
+                    remoteServerList = Nothing
+                End If
             End If
 
             Me.DialogResult = DialogResult.OK
