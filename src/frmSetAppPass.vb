@@ -62,6 +62,7 @@ Friend Class frmSetAppPass
 
             ' This replaces the designer's CenterParent setting.
             Me.StartPosition = FormStartPosition.CenterScreen
+            Me.CenterToScreen()
             Me.Visible = True
 
         Catch exp As Exception
