@@ -187,6 +187,7 @@ Friend Class frmSetClientIP
         Static cntBack As Integer = 0
         Dim strMsg As String
         Dim strTmp As String
+        Dim prvEnb As Boolean = btnOK.Enabled
         Try
             ' Exit Sub inside Try still runs the Finally block, so an ignored second click also
             ' stops the LED and clears labError.
@@ -196,9 +197,9 @@ Friend Class frmSetClientIP
                    labClientIP.Visible Then labClientIP.Focus()
 
             btnGetIP.Enabled = False
-            ' OK is disabled while detection runs, and this saved state is put back after a
-            ' successful detection.
-            Dim prvEnb As Boolean = btnOK.Enabled
+            ' OK is disabled while detection runs. Afterwards it follows the detected address,
+            ' and this saved state is put back if detection fails.
+            prvEnb = btnOK.Enabled
             btnOK.Enabled = False
 
             Dim strIP1 As String = tbxIP1.Text.Trim
@@ -248,6 +249,10 @@ Friend Class frmSetClientIP
                     btnOK.Enabled = prvEnb
                 End If
 
+                btnOK.Enabled = ValidIPAddress _
+                    (tbxIP1.Text, tbxIP2.Text, tbxIP3.Text, _
+                          tbxIP4.Text, True, strMsg)
+
                 Dim cntAdr As Integer
                 ' Counted only when modMessenger.hostName is set. With an empty name cntAdr stays
                 ' 0, and GetIP keeps the disabled state set above. One address leaves nothing else
@@ -274,6 +279,9 @@ Friend Class frmSetClientIP
                         End If
                     End With
                 End If
+            Else
+                btnOK.Enabled = prvEnb
+                btnGetIP.Enabled = True
             End If
             ' Cleared on both the normal and the error path so later edits are handled again.
             gettingIP = False
@@ -283,6 +291,8 @@ Friend Class frmSetClientIP
                   (Decrypt _
                      ("eWo@Q^cApeiBEGj?;G^TSbkdTP`TzdWleiP_Da" & _
                        "^B>^zfVJZ>O\a]W[", String.Empty, String.Empty, strTmp) & exErr.Message)
+            If Not btnOK.Enabled Then btnOK.Enabled = prvEnb
+            btnGetIP.Enabled = True
             gettingIP = False
         Finally
             ' Undoes what btnGetIP_MouseDown set up: stops the LED animation, shows the idle image
