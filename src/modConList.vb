@@ -347,13 +347,19 @@ Module modConList
 
             ' The new row is built from newEntry the same way the rows above are built from
             ' conList, so the search below treats it like an existing entry.
-            lvwItem = New ListViewItem(creColumn01)
-            With lvwItem.SubItems
-                .Add(creColumn02)
-                .Add(creColumn03)
-                .Add(creColumn04)
-                .Add(creColumn05)
-            End With
+            If serverMode = True Then
+                lvwItem = New ListViewItem(creColumn01)
+                With lvwItem.SubItems
+                    .Add(creColumn02)
+                    .Add(creColumn03)
+                    .Add(creColumn04)
+                    .Add(creColumn05)
+                End With
+            Else
+                lvwItem = New ListViewItem(creColumn02)
+                lvwItem.SubItems.Add(creColumn03)
+                lvwItem.SubItems.Add(creColumn04)
+            End If
             ' matchIndex is an index into conList, and -1 means no match.
             matchIndex = -1
             serverMatch = False
