@@ -395,7 +395,12 @@ Module modNetOps
                         End If
                         
                         If bInValid Then
-                            bError = True
+                            If bError Then
+                                sText = "GvkWjcs^UFW@CjWIaiH[]"
+                                sBuffer.Append(modRegOps.Decrypt(sText, String.Empty, String.Empty, sDecryptRef))
+                            Else
+                                bError = True
+                            End If
                             sText = "k=D_oOjZdPTohWbYbakwRH<JGETXU]i["
                             sBuffer.Append(modRegOps.Decrypt(sText, String.Empty, String.Empty, sDecryptRef))
                         End If
@@ -705,7 +710,7 @@ Module modNetOps
                         ' i5 starts at -1 and is incremented before use, so indexes
                         ' 0..iCount-1 are visited.
                         i5 = -1
-                        sIP = sIP1 & "." & sIP2 & "." & sIP3 & "." & sIP4
+                        sIP = i1.ToString & "." & i2.ToString & "." & i3.ToString & "." & i4.ToString
                         ipAddr = IPAddress.Parse(sIP)
                         
                         ' The list is resolved again on every step, always from the module's
@@ -1518,8 +1523,8 @@ Next_n_3:
                 End If
                 
                 ' Low-to-high range. Octets before icount are shared by both ends and must
-                ' equal them. From icount on, each octet must lie between the start and end
-                ' octet at that position.
+                ' equal them. From icount on, the address up to each octet must lie between
+                ' the start and end up to that octet.
                 If ikeycount = 0 Then
                     For i = 0 To 3
                         If i < icount Then
@@ -1564,7 +1569,7 @@ Next_n_3:
                                         GoTo Next_bOK
                                     End If
                                 Case 1
-                                    If iint2 >= iframint2 AndAlso iint2 <= itomint2 Then
+                                    If (iint1 & iint2) >= (iframint1 & iframint2) AndAlso (iint1 & iint2) <= (itomint1 & itomint2) Then
                                         If iint2 = iframint2 OrElse iint2 = itomint2 Then
                                         Else
                                             GoTo Next_bOK
@@ -1574,7 +1579,8 @@ Next_n_3:
                                         GoTo Next_bOK
                                     End If
                                 Case 2
-                                    If iint3 >= iframint3 AndAlso iint3 <= itomint3 Then
+                                    If (iint1 & iint2 & iint3) >= (iframint1 & iframint2 & iframint3) AndAlso _
+                                       (iint1 & iint2 & iint3) <= (itomint1 & itomint2 & itomint3) Then
                                         If iint3 = iframint3 OrElse iint3 = itomint3 Then
                                         Else
                                             GoTo Next_bOK
@@ -1584,7 +1590,8 @@ Next_n_3:
                                         GoTo Next_bOK
                                     End If
                                 Case 3
-                                    If iint4 >= iframint4 AndAlso iint4 <= itomint4 Then
+                                    If (iint1 & iint2 & iint3 & iint4) >= (iframint1 & iframint2 & iframint3 & iframint4) AndAlso _
+                                       (iint1 & iint2 & iint3 & iint4) <= (itomint1 & itomint2 & itomint3 & itomint4) Then
                                         If iint4 = iframint4 OrElse iint4 = itomint4 Then
                                         Else
                                             GoTo Next_bOK
@@ -1640,7 +1647,7 @@ Compare_Valid_to_0:
                                         GoTo Next_bOK
                                     End If
                                 Case 1
-                                    If iint2 >= itomint2 AndAlso iint2 <= iframint2 Then
+                                    If (iint1 & iint2) >= (itomint1 & itomint2) AndAlso (iint1 & iint2) <= (iframint1 & iframint2) Then
                                         If iint2 = itomint2 OrElse iint2 = iframint2 Then
                                         Else
                                             GoTo Next_bOK
@@ -1650,7 +1657,8 @@ Compare_Valid_to_0:
                                         GoTo Next_bOK
                                     End If
                                 Case 2
-                                    If iint3 >= itomint3 AndAlso iint3 <= iframint3 Then
+                                    If (iint1 & iint2 & iint3) >= (itomint1 & itomint2 & itomint3) AndAlso _
+                                       (iint1 & iint2 & iint3) <= (iframint1 & iframint2 & iframint3) Then
                                         If iint3 = itomint3 OrElse iint3 = iframint3 Then
                                         Else
                                             GoTo Next_bOK
@@ -1660,7 +1668,8 @@ Compare_Valid_to_0:
                                         GoTo Next_bOK
                                     End If
                                 Case 3
-                                    If iint4 >= itomint4 AndAlso iint4 <= iframint4 Then
+                                    If (iint1 & iint2 & iint3 & iint4) >= (itomint1 & itomint2 & itomint3 & itomint4) AndAlso _
+                                       (iint1 & iint2 & iint3 & iint4) <= (iframint1 & iframint2 & iframint3 & iframint4) Then
                                         If iint4 = itomint4 OrElse iint4 = iframint4 Then
                                         Else
                                             GoTo Next_bOK

@@ -120,6 +120,9 @@ Public Class ListFileTests
         prefs.accessPrefs.acceptList = {Entry("10.1.1.1", "10.1.1.9", String.Empty, EntryMode.UseIPOnly)}
         Assert.True(AccessListCheckOK(prefs, "any", "10.1.1.5"))
         Assert.False(AccessListCheckOK(prefs, "any", "10.1.2.5"))
+        prefs.accessPrefs.acceptList = {Entry("10.0.200.0", "10.1.10.0", String.Empty, EntryMode.UseIPOnly)}
+        Assert.True(AccessListCheckOK(prefs, "any", "10.1.5.7"))
+        Assert.False(AccessListCheckOK(prefs, "any", "10.0.5.7"))
         prefs.accessPrefs.acceptList = {Entry(String.Empty, String.Empty, "PC1", EntryMode.UseHostNameOnly)}
         Assert.True(AccessListCheckOK(prefs, "pc1", "10.1.1.5"))
         Assert.False(AccessListCheckOK(prefs, "pc2", "10.1.1.5"))
