@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 
-' Which control of frmMessenger a popup menu is for (giObjectID, set in frmMessenger.18.vb).
+' Which control of frmMessenger a popup menu is for (giObjectID, set in frmMessenger.MouseAndKeys.vb).
 Friend Enum elementID
     msgInputRichTextBox = 1100
     msgDispRichTextBox = 1200
