@@ -161,9 +161,9 @@ Partial Friend Class frmAccessList
                 Dim promptLine As String
                 promptLine = Decrypt("zfOfXPW=fNYL<^@CrAUl@VB@R>AOpCSHSvGEASCGU`N^flu`G=YahhC?yAI]^[", String.Empty, String.Empty, defVal) & vbNewLine
                 promptLine &= Decrypt("B[votVOFgVkLwvcAMmKYZYQ;yPWuLhHXsK@WMBLWMzn^ano]t[", String.Empty, String.Empty, defVal)
-                ' Only a return of 6 closes the dialog and drops the edits. Any other answer
+                ' Only Yes closes the dialog and drops the edits. Any other answer
                 ' exits and leaves the dialog open with the working lists as they are.
-                If MsgWin(promptLine, captionLine, 4, 4) = 6 Then
+                If MsgWin(promptLine, captionLine, 4, 4) = DialogResult.Yes Then
                     Me.Close()
                 Else
                     Exit Sub

@@ -299,9 +299,9 @@ Partial Friend Class frmMessageDisplay
                                     ' used.
                                     Dim intAnswer As Integer = MsgWin(strMsg.ToString(), strPassword, 4, 4)
                                     strMsg = Nothing
-                                    ' The list is built only when MsgWin returns 6. Any other
+                                    ' The list is built only when MsgWin returns Yes. Any other
                                     ' answer leaves acceptOnlyList as it was.
-                                    If intAnswer = 6 Then
+                                    If intAnswer = DialogResult.Yes Then
                                         Dim index As Integer
                                         ' ReDim without Preserve replaces acceptOnlyList, so it
                                         ' holds only this batch of senders and none added before.
@@ -361,7 +361,7 @@ Partial Friend Class frmMessageDisplay
                                     strMsg.Append(Decrypt(strCrypt, String.Empty, String.Empty, strDecryptErr))
                                     Dim intAnswer As Integer = MsgWin(strMsg.ToString(), strPassword, 4, 4)
                                     strMsg = Nothing
-                                    If intAnswer = 6 Then
+                                    If intAnswer = DialogResult.Yes Then
                                         Dim index As Integer
                                         ReDim acceptOnlyList(itemCount - 1)
                                         For index = 0 To itemCount - 1
@@ -426,8 +426,8 @@ Partial Friend Class frmMessageDisplay
                                     End If
                                     Dim intAnswer As Integer = MsgWin(strMsg.ToString(), strPassword, 4, 4)
                                     strMsg = Nothing
-                                    ' The refuse list is rebuilt only when MsgWin returns 6.
-                                    If intAnswer = 6 Then
+                                    ' The refuse list is rebuilt only when MsgWin returns Yes.
+                                    If intAnswer = DialogResult.Yes Then
                                         Dim index As Integer
                                         ' ReDim replaces lockOutList, so it holds only the rows
                                         ' picked this time.
@@ -480,7 +480,7 @@ Partial Friend Class frmMessageDisplay
                                     strMsg.Append(Decrypt(strCrypt, String.Empty, String.Empty, strDecryptErr))
                                     Dim intAnswer As Integer = MsgWin(strMsg.ToString(), strPassword, 4, 4)
                                     strMsg = Nothing
-                                    If intAnswer = 6 Then
+                                    If intAnswer = DialogResult.Yes Then
                                         Dim index As Integer
                                         ReDim lockOutList(itemCount - 1)
                                         For index = 0 To itemCount - 1

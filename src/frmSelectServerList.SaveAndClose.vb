@@ -285,9 +285,9 @@ Partial Friend Class frmSelectServerList
                         theParam = modRegOps.Decrypt("twvwb^msnh`[sGybpQOisvrHILUmdjfO\pmobc>;r^O?W@YaUcsBrRj]O[", String.Empty, String.Empty, sDecryptOut)
                     End If
 
-                    ' 7 matches DialogResult.No. Returning here writes nothing to remoteServerList
-                    ' and sets no DialogResult, so the user can go on editing.
-                    If MsgWin(theMessage, theParam, 4, 4) = 7 Then
+                    ' On No, returning here writes nothing to remoteServerList and sets no
+                    ' DialogResult, so the user can go on editing.
+                    If MsgWin(theMessage, theParam, 4, 4) = DialogResult.No Then
                         Exit Sub
                     End If
                 End If
