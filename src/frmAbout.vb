@@ -227,11 +227,11 @@ Friend Class frmAbout
     Private Sub lnkObnoVio_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkObnoVio.LinkClicked
         ' Static, so it persists across clicks and ignores new clicks until the current launch
         ' attempt ends.
-        Static Bussy As Boolean = False
+        Static busy As Boolean = False
         Dim sStrOut, sErrOut As String
         Try
-            If Not Bussy Then
-                Bussy = True
+            If Not busy Then
+                busy = True
 
                 Dim iRet As Integer = 0
                 ' The command is the Program Files folder plus a decoded path.
@@ -254,7 +254,7 @@ Friend Class frmAbout
                     MsgWin(sXORKey, sStr, MsgWinStyle.CenterFormCursor + MsgWinStyle.BreakAfter20, MsgWinIcons.Exclamation)
                 End If
 
-                Bussy = False
+                busy = False
                 If labAboutTitle.Visible AndAlso labAboutTitle.Visible Then
                     labAboutTitle.Focus()
                 End If
@@ -266,7 +266,7 @@ Friend Class frmAbout
                 MessageBox.Show(sXORKey + oEx.Message)
             End If
             ' Reset here as well, so a failed launch does not block later clicks.
-            Bussy = False
+            busy = False
         End Try
     End Sub
 
