@@ -1385,20 +1385,7 @@ Friend Class ConnectionClient
 														End Try
 													
 														' Enable Connect and Disconnect button
-														With winServer
-															If OkToConnect() = True Then        '  Add or delete servers.
-																If .btnConnect.Enabled = False Then .btnConnect.Enabled = True
-															ElseIf .btnConnect.Enabled <> False Then
-																.btnConnect.Enabled = False
-															End If
-															If onlineList Is Nothing AndAlso linkServerList Is Nothing Then        '  Disconnect
-																If .btnDisconnect.Enabled <> False Then .btnDisconnect.Enabled = False
-																If .mniTooConList.Enabled <> False Then .mniTooConList.Enabled = False
-															Else
-																If .btnDisconnect.Enabled = False Then .btnDisconnect.Enabled = True
-																If .mniTooConList.Enabled = False Then .mniTooConList.Enabled = True
-															End If
-														End With
+														UpdateServerButtons()
 													End If
 													
 													If receiveMsg.msgOnlineListResponse.localUpdate = False Then
@@ -1562,20 +1549,7 @@ Friend Class ConnectionClient
 														End If
 														If Not winServer Is Nothing Then
 															' Enable Connect and Disconnect button
-															With winServer
-																If OkToConnect() = True Then        '  Add or delete servers.
-																	If .btnConnect.Enabled = False Then .btnConnect.Enabled = True
-																ElseIf .btnConnect.Enabled <> False Then
-																	.btnConnect.Enabled = False
-																End If
-																If onlineList Is Nothing AndAlso linkServerList Is Nothing Then        '  Disconnect
-																	If .btnDisconnect.Enabled <> False Then .btnDisconnect.Enabled = False
-																	If .mniTooConList.Enabled <> False Then .mniTooConList.Enabled = False
-																Else
-																	If .btnDisconnect.Enabled = False Then .btnDisconnect.Enabled = True
-																	If .mniTooConList.Enabled = False Then .mniTooConList.Enabled = True
-																End If
-															End With
+															UpdateServerButtons()
 														End If
 													End If
 
@@ -2077,20 +2051,7 @@ Friend Class ConnectionClient
 				
 			If Not winServer Is Nothing Then
 				' Enable Connect and Disconnect button
-				With winServer
-					If OkToConnect() = True Then        '  Add or delete servers.
-						If .btnConnect.Enabled = False Then .btnConnect.Enabled = True
-					ElseIf .btnConnect.Enabled <> False Then
-						.btnConnect.Enabled = False
-					End If
-					If onlineList Is Nothing AndAlso linkServerList Is Nothing Then        '  Disconnect
-						If .btnDisconnect.Enabled <> False Then .btnDisconnect.Enabled = False
-						If .mniTooConList.Enabled <> False Then .mniTooConList.Enabled = False
-					Else
-						If .btnDisconnect.Enabled = False Then .btnDisconnect.Enabled = True
-						If .mniTooConList.Enabled = False Then .mniTooConList.Enabled = True
-					End If
-				End With
+				UpdateServerButtons()
 			End If
 				
 			System.GC.Collect()
