@@ -1120,6 +1120,8 @@ Friend Class ConnectionClient
 												End Try
 												
 											Case MessageType.OnlineListResponse
+												' One lock with ConnectionServer, so one connection thread at a time rewrites the online list.
+												SyncLock ConnectionServer.mListLock
 												waitCount = 0
 												Do While onlineListBusy = True OrElse listUpdateBusy = True
 													waitCount += 1
@@ -1453,8 +1455,10 @@ Friend Class ConnectionClient
 												Catch
 												End Try
 												onlineListBusy = False
+												End SyncLock
 									
 											Case MessageType.ListUpdateRequest
+												SyncLock ConnectionServer.mListLock
 												waitCount = 0
 												Do While onlineListBusy = True OrElse listUpdateBusy = True
 													waitCount += 1
@@ -1672,6 +1676,7 @@ Friend Class ConnectionClient
 												Catch
 												End Try
 												listUpdateBusy = False
+												End SyncLock
 
 											Case MessageType.ListUpdateResponse
 

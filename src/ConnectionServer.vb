@@ -18,7 +18,8 @@ Friend Class ConnectionServer
 
     Private mReadStr As String
     Private mReadFailed As Boolean
-    Private Shared ReadOnly mListLock As New Object
+    ' ConnectionClient takes this lock too: both kinds of connection thread rewrite the online list.
+    Friend Shared ReadOnly mListLock As New Object
 
     Friend Property args() As Object()
 

@@ -39,7 +39,7 @@ Partial Class frmAccessList
         Dim currIndex As Integer, sBuffLength As Integer, sKeyStart As Integer, sKeyEnd As Integer, entryEnd1 As Integer, endOfList As Integer, entryCount As Integer, entryOpt As Integer, sTemp As String
         Dim binDec As String, sRef As String, errRef As String, appPassLoginPass As String = String.Empty, appPassSaved As String = String.Empty, passHintSaved As String = String.Empty, endReached As Boolean, entryOK As Boolean
         Dim sFrIP As String, sToIP As String, sHostName As String
-        Dim showExt As String, hideOne As String, hideFrom As String, hideAll As String
+        Dim showExt As String = "Use IP Only", hideOne As String = "Use Host Name Only", hideFrom As String = "Use Either IP Or Host Name", hideAll As String = "Use Both IP And Host Name"
         Try
             OpenAccessList = False
             Dim filePrefs As New clsAccessPrefs

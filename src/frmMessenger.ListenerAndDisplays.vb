@@ -109,14 +109,15 @@ Partial Friend Class frmMessenger
                         'There are some active connections
                         clientListIndex = newIndex + 1
                     Else
-                        'There is no activate connection
-                        clientListIndex = clientConnection.Length
+                        'There is no activate connection, so the list starts again at its first slot
+                        clientListIndex = 0
                     End If
 
                     If clientListIndex > 0 Then
                         ' ReDim Preserve keeps the compacted entries and makes clientListIndex the
-                        ' upper bound, so the accepted client lands in the last slot.
-                        ReDim Preserve clientConnection(clientListIndex)
+                        ' upper bound, so the accepted client lands in the last slot. An array that
+                        ' has that size already is kept, so a slot that a client frees meanwhile stays free.
+                        If clientListIndex <> clientConnection.Length - 1 Then ReDim Preserve clientConnection(clientListIndex)
                     Else
                         ReDim clientConnection(clientListIndex)
                     End If
@@ -578,7 +579,8 @@ Partial Friend Class frmMessenger
 
             Try
                 ' Control states are set in Finally, so they are refreshed whether Connect
-                ' succeeds or throws.
+                ' succeeds or throws. This is the connector's thread, so the form's thread sets them.
+                Me.Invoke(New MethodInvoker(Sub()
                 If (serverMode) Then
                     ' Reset leaves mreConnect unsignalled, so anything waiting on it blocks until
                     ' it is set again.
@@ -612,6 +614,7 @@ Partial Friend Class frmMessenger
                         If Not (btnDisconnect.Enabled) Then btnDisconnect.Enabled = True
                     End If
                 End If
+                End Sub))
             Catch
             End Try
 

@@ -46,6 +46,9 @@ Public Class ListFileTests
             accessPrefs = New clsAccessPrefs()
             AnswerFileDialog(file)
             f.mnuFilOpen.PerformClick()
+            ' The rule column shows each entry's mode, as the form's own lists name it.
+            Assert.Equal("Use Either IP Or Host Name", f.lvwAcceptList.Items(0).SubItems(3).Text)
+            Assert.Equal("Use Both IP And Host Name", f.lvwRefuseList.Items(0).SubItems(3).Text)
         End Using
         Assert.True(accessPrefs.acceptListEnable)
         Assert.False(accessPrefs.refuseListEnable)

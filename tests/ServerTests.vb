@@ -173,16 +173,22 @@ Public Class ServerTests
         Assert.Equal(ResultType.Accept, answer.msgLoginResponse.result)
         Assert.Null(TryLogin(port, "ben", second))
 
-        appExit = True
-        PumpUntil(Function() Not listen.IsAlive)
-        Assert.False(listen.IsAlive)
-        second.Close()
+        ' When the first client stops, its slot is free again, and the waiting client is taken.
         Dim writer As New BinaryWriter(first.GetStream())
         writer.Write(Hash("Client Stops") & ControlChars.NullChar)
         writer.Flush()
+        Dim benTaken As Func(Of Boolean) = Function() onlineList IsNot Nothing AndAlso onlineList.Length = 1 AndAlso onlineList(0).name = "ben"
+        PumpUntil(benTaken)
+        Dim taken As Boolean = benTaken()
+
+        appExit = True
+        PumpUntil(Function() Not listen.IsAlive)
+        Assert.False(listen.IsAlive)
+        Assert.True(taken)
         ' The program is leaving (appExit), so its lists are not updated any more.
         PumpUntil(Function() False, 0.5)
         first.Close()
+        second.Close()
     End Sub
 
 End Class
